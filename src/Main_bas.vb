@@ -92,6 +92,35 @@ Public Module Main_bas
         AdviseWarningMessage
         AdviseInformationMessage
     End Enum
+    Public Enum ControllerTypeEnum
+        P_PLUS = 0
+        P3 = 3
+        FDC_MCT4 = 4
+        FDC_FDC4 = 5
+    End Enum
+    Public Enum CommStatusEnum
+        OFF = 0
+        CLOSED = 3
+        PENDING = 4
+    End Enum
+    Public Enum BaudEnum
+        B2400 = 0
+        B4800 = 1
+        B9600 = 2
+        B19200 = 3
+        B38400 = 4
+        B57600 = 5
+        B115200 = 6
+    End Enum
+    Public Enum PPNParityEnum
+        NONE = 0
+        ODD = 1
+        EVEN = 2
+    End Enum
+    Public Enum CtrlProcessUnit
+        DegF = 0
+        DegC = 1
+    End Enum
     Public Enum AdviseResponses
         ResponseOK
         ResponseYes

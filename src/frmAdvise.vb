@@ -59,10 +59,10 @@ Public Class frmAdvise
             Case AdviseLevels.AdviseWarningQuery
                 picIcon.Image = My.Resources.AdviseQuery
 
-            Case AdviseLevels.AdviseWarning
+            Case AdviseLevels.AdviseWarningMessage
                 picIcon.Image = My.Resources.AdviseWarn()
 
-            Case AdviseLevels.AdviseInfo
+            Case AdviseLevels.AdviseInformationMessage
                 picIcon.Image = My.Resources.AdviseInfo()
 
         End Select

@@ -270,7 +270,7 @@ Public Class frmSetup
         If idx >= 0 And idx < ControlCount Then
             ' Editing is refused above PENDING, while deleting needs a status no higher than OFF.
             If ControlNetwork(idx).Status.CommStatus > CommStatusEnum.PENDING Then
-                DoAdvise(AdviseType2.INFO, "Control is logging data, cannot edit", False)
+                DoAdvise(AdviseLevels.AdviseInformationMessage, "Control is logging data, cannot edit", False)
                 Exit Sub
             End If
             Tag = "Edit"
@@ -394,10 +394,10 @@ Public Class frmSetup
                     End Select
                 Next
                 If mct4ProblemBaud Then
-                    DoAdvise(CType(3, AdviseType2), "FDC MCT4/B controllers require a 9600 baud rate." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
+                    DoAdvise(CType(3, AdviseLevels), "FDC MCT4/B controllers require a 9600 baud rate." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
                 End If
                 If fdc4ppnx100ProblemBaud Then
-                    DoAdvise(CType(3, AdviseType2), "Controllers exist with a maximum baud rate of 38400." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
+                    DoAdvise(CType(3, AdviseLevels), "Controllers exist with a maximum baud rate of 38400." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
                 End If
             End If
         End If
@@ -435,13 +435,13 @@ Public Class frmSetup
         If ControlNetwork Is Nothing Then ControlCount = 0
         If idx >= 0 And idx < ControlCount Then
             If ControlNetwork(idx).Status.CommStatus > CommStatusEnum.OFF Then
-                DoAdvise(AdviseType2.INFO, "Control must be disabled to be deleted", False)
+                DoAdvise(AdviseLevels.AdviseInformationMessage, "Control must be disabled to be deleted", False)
                 Exit Sub
             End If
             ' Only a unit whose ParentID is Integer.MaxValue can be deleted. Any other value
             ' blocks it.
             If ControlNetwork(idx).ParentID <> Integer.MaxValue Then
-                DoAdvise(AdviseType2.INFO, "Control must be removed from Run Multiple form before being deleted", False)
+                DoAdvise(AdviseLevels.AdviseInformationMessage, "Control must be removed from Run Multiple form before being deleted", False)
                 Exit Sub
             End If
             If IsSure("", "delete this controller from the network") Then

@@ -38,9 +38,9 @@ Public Class frmUnit
 
         ' An index outside the array leaves the title and labels as they were.
         If IDX >= 0 And IDX < ControlNetwork.Length Then
-            ' This depends on the order of CommState, since only states ranked above CLOSED count
+            ' This depends on the order of CommStatusEnum, since only states ranked above CLOSED count
             ' as online.
-            CommStatOK = ControlNetwork(IDX).Status.CommStatus > CommState.CLOSED
+            CommStatOK = ControlNetwork(IDX).Status.CommStatus > CommStatusEnum.CLOSED
             I = ControlNetwork(IDX).Status.CommStatus
 
         Else

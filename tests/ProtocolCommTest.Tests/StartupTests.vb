@@ -1,0 +1,18 @@
+Public Class StartupTests
+
+    <Fact>
+    Public Sub StartOnEmptySettingsFolderWritesDefaults()
+        Dim dir As String = EmptySettingsFolder()
+
+        Ui.Run(Sub() My.MyProject.Forms.frmMain.Show())
+
+        Dim parms() As String = File.ReadAllLines(Path.Combine(dir, "ProtoComPrm.dat"))
+        Assert.Equal(New String() {"com1", "3", "0"}, parms.Skip(1).ToArray())
+        Dim net() As String = File.ReadAllLines(Path.Combine(dir, "ProtoComNet.dat"))
+        Assert.Equal("1", net(5))
+        Assert.Equal("0.0.0.0,1", net(7))
+        Assert.Equal("3", net(15))
+        Assert.Equal(1, ControlCount)
+    End Sub
+
+End Class

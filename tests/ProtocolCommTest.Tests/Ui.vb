@@ -1,0 +1,34 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs a test's steps on a thread of their own, as the program's UI thread: the forms' default
+''' instances and their timers belong to that thread, so each run starts with fresh forms.
+''' </summary>
+Friend Module Ui
+
+    Friend Sub Run(ByVal steps As Action)
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    steps()
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>
+    ''' The program's settings folder under the test run's HOME, emptied.
+    ''' </summary>
+    Friend Function EmptySettingsFolder() As String
+        Dim dir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "ValriBex")
+        If Directory.Exists(dir) Then Directory.Delete(dir, True)
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+
+End Module
