@@ -1,5 +1,8 @@
 Imports System.Threading
 
+' The program keeps its state in one module, so its tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs a test's steps on a thread of their own, as the program's UI thread: the forms' default
 ''' instances and their timers belong to that thread, so each run starts with fresh forms.
