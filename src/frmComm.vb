@@ -502,10 +502,9 @@ Public Class frmComm
                                             ControlNetwork(PollControl).Data.ProcPV = MsgWordVal(RxMessage, offset + 70) / 10 '1=0.1
                                             Dim bytes() As Byte = BitConverter.GetBytes(MsgWordVal(RxMessage, offset + 8))
                                             Dim bits As BitArray = New BitArray(bytes)
-                                            ' Only the word's lowest bit is used. CShort(True) is
-                                            ' -1 in Visual Basic, so a set bit stores -1 and a
-                                            ' clear bit stores 0.
-                                            ControlNetwork(PollControl).Data.ProcPVStatus = CShort(bits(0))
+                                            ' Only the word's lowest bit is used: a set bit is a
+                                            ' sensor fault, status 1, and a clear bit stores 0.
+                                            ControlNetwork(PollControl).Data.ProcPVStatus = If(bits(0), 1S, 0S)
                                             If IsLoaded(frmNetSummary) Then frmNetSummary.UpdateSummaryRow(PollControl)
                                             TransCompleted = True
                                             CurrentTransaction.Type = -1
@@ -557,10 +556,11 @@ Public Class frmComm
                                                         PVHi = 45536
                                                 End Select
                                             End If
-                                            ' The raw word is mapped linearly across 65535 counts
-                                            ' starting at PVLo. With the -1999.9 to 4553.6 range
-                                            ' one count is 0.1, so a raw 1000 gives -1899.9.
-                                            ControlNetwork(PollControl).Data.ProcPV = (PVHi - PVLo) / 65535 * MsgWordVal(RxMessage, offset + 128) + PVLo
+                                            ' The raw word, read unsigned, is mapped linearly
+                                            ' across 65535 counts starting at PVLo. With the
+                                            ' -1999.9 to 4553.6 range one count is 0.1, so a raw
+                                            ' 1000 gives -1899.9.
+                                            ControlNetwork(PollControl).Data.ProcPV = (PVHi - PVLo) / 65535 * (MsgWordVal(RxMessage, offset + 128) And &HFFFF) + PVLo
                                             Select Case MsgWordVal(RxMessage, offset + 138)  'input status
                                                 Case 30, 39, 40
                                                     ControlNetwork(PollControl).Data.ProcPVStatus = 1

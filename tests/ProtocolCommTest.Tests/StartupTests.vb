@@ -4,7 +4,7 @@ Public Class StartupTests
     Public Sub StartOnEmptySettingsFolderWritesDefaults()
         Dim dir As String = EmptySettingsFolder()
 
-        Ui.Run(Sub() My.MyProject.Forms.frmMain.Show())
+        Ui.Run(AddressOf StartProgram)
 
         Dim parms() As String = File.ReadAllLines(Path.Combine(dir, "ProtoComPrm.dat"))
         Assert.Equal(New String() {"com1", "3", "0"}, parms.Skip(1).ToArray())

@@ -25,6 +25,26 @@ Friend Module Ui
     End Sub
 
     ''' <summary>
+    ''' Starts the program as a fresh process would: no controllers or windows yet, then frmMain.
+    ''' </summary>
+    Friend Sub StartProgram()
+        ControlNetwork = Nothing
+        CWindow = Nothing
+        My.MyProject.Forms.frmMain.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Lets the program's timers run, on this thread, until the condition holds or the time is up.
+    ''' </summary>
+    Friend Function PumpUntil(ByVal condition As Func(Of Boolean), ByVal seconds As Integer) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do Until condition() OrElse sw.Elapsed.TotalSeconds > seconds
+            Wait(50)
+        Loop
+        Return condition()
+    End Function
+
+    ''' <summary>
     ''' The program's settings folder under the test run's HOME, emptied.
     ''' </summary>
     Friend Function EmptySettingsFolder() As String

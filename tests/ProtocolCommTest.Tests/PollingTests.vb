@@ -1,0 +1,123 @@
+''' <summary>
+''' Polling over Modbus TCP, through frmComm as the program starts it, against the controller
+''' stand-in of stubs/ at 127.0.0.1.
+''' </summary>
+Public Class PollingTests
+
+    Private Shared Function StartStandIn(ByVal registerLines As IEnumerable(Of String)) As Process
+        Dim registerFile As String = Path.GetTempFileName()
+        File.WriteAllLines(registerFile, registerLines)
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ModbusStandIn.exe") & """ """ & registerFile & """")
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Dim standIn As Process = Process.Start(info)
+        Assert.NotNull(standIn.StandardOutput.ReadLine())      ' it is listening
+        Return standIn
+    End Function
+
+    ''' <summary>
+    ''' Writes the settings, Ethernet with the short timeout, and a network of one enabled
+    ''' controller at 127.0.0.1.
+    ''' </summary>
+    Private Shared Function WriteSettings(ByVal address As Short, ByVal type As Short) As String
+        Dim dir As String = EmptySettingsFolder()
+        File.WriteAllText(Path.Combine(dir, ParmsFile), String.Join(vbCrLf, {"saved", "Ethernet", "3", "0", ""}))
+        File.WriteAllText(Path.Combine(dir, NetworkFile), String.Join(vbCrLf,
+            {"-1", "0", "0", "0", "0", "1",
+             "Oven", "127.0.0.1," & address, "0", "1", "-1", "100", "0", "0", "200", CStr(type), ""}))
+        Return dir
+    End Function
+
+    Private Shared Function Registers(ByVal unit As Integer, ByVal type As Short, ByVal lines As String) As List(Of String)
+        Dim table As New List(Of String)
+        ' The FDC types read a block of holding registers at once: 0 to 99, or 0 to 79.
+        Dim block As Integer = If(type = ControllerTypeEnum.FDC_MCT4, 100, If(type = ControllerTypeEnum.FDC_FDC4, 80, 0))
+        For r As Integer = 0 To block - 1
+            table.Add(unit & " holding " & r & " 0")
+        Next
+        For Each line As String In lines.Split("|"c)
+            table.Add(unit & " " & line)
+        Next
+        Return table
+    End Function
+
+    Private Const Protocol3 As String = "holding 1025 1|holding 17415 1805|holding 1032 0|holding 1033 0|holding 1034 0"
+
+    <Theory>
+    <InlineData(0S, "holding 0 0|holding 1 1|input 0 392|input 1 0|input 2 0|input 3 -1", 200.0, 1S, 2S)>
+    <InlineData(3S, "holding 1025 2|holding 17415 -125|holding 1032 0|holding 1033 0|holding 1034 1", -12.5, 0S, 3S)>
+    <InlineData(4S, "holding 4 1|holding 35 2505|holding 71 2", 250.5, -1S, 1S)>
+    <InlineData(5S, "holding 4 0|holding 5 0|holding 6 1|holding 64 43000|holding 69 39", 2300.1, 1S, 1S)>
+    Public Sub PollingReadsEachControllerType(ByVal type As Short, ByVal lines As String, ByVal temperature As Double, ByVal unit As Short, ByVal sensor As Short)
+        WriteSettings(1, type)
+        Dim standIn As Process = StartStandIn(Registers(1, type, lines))
+        Try
+            Ui.Run(Sub()
+                       StartProgram()
+                       PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 4 AndAlso
+                                            ControlNetwork(0).Status.ProcessUnit = unit AndAlso
+                                            Math.Abs(ControlNetwork(0).Data.ProcPV - temperature) < 0.01 AndAlso
+                                            ControlNetwork(0).Data.ProcPVStatus = sensor, 10)
+                       Assert.Equal("Online", CommStatStr(ControlNetwork(0).Status.CommStatus))
+                       Assert.Equal(unit, ControlNetwork(0).Status.ProcessUnit)
+                       Assert.Equal(temperature, ControlNetwork(0).Data.ProcPV, 2)
+                       Assert.Equal(sensor, ControlNetwork(0).Data.ProcPVStatus)
+                   End Sub)
+        Finally
+            standIn.Kill()
+            standIn.WaitForExit()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AUnitTheGatewayLacksStaysEnabledAndNeverComesOnline()
+        WriteSettings(9, ControllerTypeEnum.P3)
+        Dim standIn As Process = StartStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3))
+        Try
+            Ui.Run(Sub()
+                       Dim advises As Integer = Application.OpenForms.OfType(Of frmAdvise)().Count()
+                       StartProgram()
+                       Assert.False(PumpUntil(Function() ControlNetwork(0).Status.CommStatus <> 1, 4))
+                       ' Exception 11 is taken as a timeout: no message about it.
+                       Assert.Equal(advises, Application.OpenForms.OfType(Of frmAdvise)().Count())
+                   End Sub)
+        Finally
+            standIn.Kill()
+            standIn.WaitForExit()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AMissingRegisterDisablesTheControllerAndSavesThat()
+        Dim dir As String = WriteSettings(1, ControllerTypeEnum.P3)
+        Dim standIn As Process = StartStandIn(Registers(1, ControllerTypeEnum.P3, "holding 1025 1|holding 1032 0|holding 1033 0|holding 1034 0"))
+        Try
+            Ui.Run(Sub()
+                       StartProgram()
+                       Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 0, 10))
+                   End Sub)
+            Assert.Equal("0", File.ReadAllLines(Path.Combine(dir, NetworkFile))(9))
+        Finally
+            standIn.Kill()
+            standIn.WaitForExit()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnOnlineControllerDropsOfflineWhenTheGatewayStops()
+        WriteSettings(1, ControllerTypeEnum.P3)
+        Dim standIn As Process = StartStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3))
+        Try
+            Ui.Run(Sub()
+                       StartProgram()
+                       Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 4, 10))
+                       standIn.Kill()
+                       standIn.WaitForExit()
+                       Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 2, 10))
+                   End Sub)
+        Finally
+            If Not standIn.HasExited Then standIn.Kill()
+        End Try
+    End Sub
+
+End Class
