@@ -4,16 +4,25 @@
 ''' </summary>
 Public Class PollingTests
 
-    Private Shared Function StartStandIn(ByVal registerLines As IEnumerable(Of String)) As Process
+    ''' <summary>
+    ''' Starts the stand-in with these registers, runs the steps as the program's UI thread and
+    ''' stops the stand-in again.
+    ''' </summary>
+    Private Shared Sub WithStandIn(ByVal registerLines As IEnumerable(Of String), ByVal steps As Action(Of Process))
         Dim registerFile As String = Path.GetTempFileName()
         File.WriteAllLines(registerFile, registerLines)
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ModbusStandIn.exe") & """ """ & registerFile & """")
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         Dim standIn As Process = Process.Start(info)
-        Assert.NotNull(standIn.StandardOutput.ReadLine())      ' it is listening
-        Return standIn
-    End Function
+        Try
+            Assert.NotNull(standIn.StandardOutput.ReadLine())      ' it is listening
+            Ui.Run(Sub() steps(standIn))
+        Finally
+            If Not standIn.HasExited Then standIn.Kill()
+            standIn.WaitForExit()
+        End Try
+    End Sub
 
     ''' <summary>
     ''' Writes the settings, Ethernet with the short timeout, and a network of one enabled
@@ -50,74 +59,55 @@ Public Class PollingTests
     <InlineData(5S, "holding 4 0|holding 5 0|holding 6 1|holding 64 43000|holding 69 39", 2300.1, 1S, 1S)>
     Public Sub PollingReadsEachControllerType(ByVal type As Short, ByVal lines As String, ByVal temperature As Double, ByVal unit As Short, ByVal sensor As Short)
         WriteSettings(1, type)
-        Dim standIn As Process = StartStandIn(Registers(1, type, lines))
-        Try
-            Ui.Run(Sub()
-                       StartProgram()
-                       PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 4 AndAlso
-                                            ControlNetwork(0).Status.ProcessUnit = unit AndAlso
-                                            Math.Abs(ControlNetwork(0).Data.ProcPV - temperature) < 0.01 AndAlso
-                                            ControlNetwork(0).Data.ProcPVStatus = sensor, 10)
-                       Assert.Equal("Online", CommStatStr(ControlNetwork(0).Status.CommStatus))
-                       Assert.Equal(unit, ControlNetwork(0).Status.ProcessUnit)
-                       Assert.Equal(temperature, ControlNetwork(0).Data.ProcPV, 2)
-                       Assert.Equal(sensor, ControlNetwork(0).Data.ProcPVStatus)
-                   End Sub)
-        Finally
-            standIn.Kill()
-            standIn.WaitForExit()
-        End Try
+        WithStandIn(Registers(1, type, lines),
+                    Sub(standIn)
+                        StartProgram()
+                        PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 4 AndAlso
+                                             ControlNetwork(0).Status.ProcessUnit = unit AndAlso
+                                             Math.Abs(ControlNetwork(0).Data.ProcPV - temperature) < 0.01 AndAlso
+                                             ControlNetwork(0).Data.ProcPVStatus = sensor, 10)
+                        Assert.Equal("Online", CommStatStr(ControlNetwork(0).Status.CommStatus))
+                        Assert.Equal(unit, ControlNetwork(0).Status.ProcessUnit)
+                        Assert.Equal(temperature, ControlNetwork(0).Data.ProcPV, 2)
+                        Assert.Equal(sensor, ControlNetwork(0).Data.ProcPVStatus)
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub AUnitTheGatewayLacksStaysEnabledAndNeverComesOnline()
         WriteSettings(9, ControllerTypeEnum.P3)
-        Dim standIn As Process = StartStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3))
-        Try
-            Ui.Run(Sub()
-                       Dim advises As Integer = Application.OpenForms.OfType(Of frmAdvise)().Count()
-                       StartProgram()
-                       Assert.False(PumpUntil(Function() ControlNetwork(0).Status.CommStatus <> 1, 4))
-                       ' Exception 11 is taken as a timeout: no message about it.
-                       Assert.Equal(advises, Application.OpenForms.OfType(Of frmAdvise)().Count())
-                   End Sub)
-        Finally
-            standIn.Kill()
-            standIn.WaitForExit()
-        End Try
+        WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
+                    Sub(standIn)
+                        Dim advises As Integer = Application.OpenForms.OfType(Of frmAdvise)().Count()
+                        StartProgram()
+                        Assert.False(PumpUntil(Function() ControlNetwork(0).Status.CommStatus <> 1, 4))
+                        ' Exception 11 is taken as a timeout: no message about it.
+                        Assert.Equal(advises, Application.OpenForms.OfType(Of frmAdvise)().Count())
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub AMissingRegisterDisablesTheControllerAndSavesThat()
         Dim dir As String = WriteSettings(1, ControllerTypeEnum.P3)
-        Dim standIn As Process = StartStandIn(Registers(1, ControllerTypeEnum.P3, "holding 1025 1|holding 1032 0|holding 1033 0|holding 1034 0"))
-        Try
-            Ui.Run(Sub()
-                       StartProgram()
-                       Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 0, 10))
-                   End Sub)
-            Assert.Equal("0", File.ReadAllLines(Path.Combine(dir, NetworkFile))(9))
-        Finally
-            standIn.Kill()
-            standIn.WaitForExit()
-        End Try
+        WithStandIn(Registers(1, ControllerTypeEnum.P3, "holding 1025 1|holding 1032 0|holding 1033 0|holding 1034 0"),
+                    Sub(standIn)
+                        StartProgram()
+                        Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 0, 10))
+                        Assert.Equal("0", File.ReadAllLines(Path.Combine(dir, NetworkFile))(9))
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub AnOnlineControllerDropsOfflineWhenTheGatewayStops()
         WriteSettings(1, ControllerTypeEnum.P3)
-        Dim standIn As Process = StartStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3))
-        Try
-            Ui.Run(Sub()
-                       StartProgram()
-                       Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 4, 10))
-                       standIn.Kill()
-                       standIn.WaitForExit()
-                       Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 2, 10))
-                   End Sub)
-        Finally
-            If Not standIn.HasExited Then standIn.Kill()
-        End Try
+        WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
+                    Sub(standIn)
+                        StartProgram()
+                        Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 4, 10))
+                        standIn.Kill()
+                        standIn.WaitForExit()
+                        Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 2, 10))
+                    End Sub)
     End Sub
 
 End Class
