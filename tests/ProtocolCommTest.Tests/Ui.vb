@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ' The program keeps its state in one module, so its tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
