@@ -326,6 +326,9 @@ Public Class MBTCPClient
     'Tx modbus message
     Public Sub TxMBMessage(ByVal MB_Msg As String)
         Dim txdata As Byte()
+        'Drop what an earlier request left unread, so its reply cannot answer this one
+        MBTCP_ExpectedTID.Clear()
+        If Not IsNothing(tcpSock) Then ClearSocketRxBuffer()
         txdata = BuildMsg(MB_Msg)
         WriteSyncData(txdata)
     End Sub

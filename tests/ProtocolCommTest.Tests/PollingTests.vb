@@ -98,6 +98,23 @@ Public Class PollingTests
     End Sub
 
     <Fact>
+    Public Sub AReplyLeftUnreadIsNotTakenAsTheAnswerToALaterRequest()
+        WriteSettings(1, ControllerTypeEnum.P3)
+        WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
+                    Sub(standIn)
+                        StartProgram()
+                        Assert.True(PumpUntil(Function() ControlNetwork(0).Status.ProcessUnit = 1 AndAlso ControlNetwork(0).Data.ProcPV = 180.5, 10))
+                        ' Between two transactions, a read of holding 1025 whose reply nobody reads, as a
+                        ' timed-out request leaves.
+                        PumpUntil(Function() Not _frmComm.CurrentCommTransaction.Busy, 2)
+                        ControlNetwork(0).MBTCP.TxMBMessage("      " & Chr(1) & Chr(3) & Chr(4) & Chr(1) & Chr(0) & Chr(1))
+                        PumpUntil(Function() ControlNetwork(0).Status.ProcessUnit <> 1 OrElse ControlNetwork(0).Data.ProcPV <> 180.5, 4)
+                        Assert.Equal(1S, ControlNetwork(0).Status.ProcessUnit)
+                        Assert.Equal(180.5, ControlNetwork(0).Data.ProcPV)
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AnOnlineControllerDropsOfflineWhenTheGatewayStops()
         WriteSettings(1, ControllerTypeEnum.P3)
         WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
