@@ -15,4 +15,23 @@ Public Class StartupTests
         Assert.Equal(1, ControlCount)
     End Sub
 
+    <Fact>
+    Public Sub OnceRunningTheAboutBoxOffersTheLicenseAndShowsIt()
+        EmptySettingsFolder()
+        Dim shown As String = Nothing
+        Ui.Run(Sub()
+                   StartProgram()
+                   Dim about As New AboutBox()
+                   about.Show()
+                   Assert.True(about.Button1.Visible)
+                   Answer(Of TextDisplay)(Sub(license)
+                                              shown = license.Text & ": " & license.RichTextBox1.Text
+                                              license.Close()
+                                          End Sub)
+                   about.Button1.PerformClick()
+               End Sub)
+        Assert.StartsWith("End User License Agreement: End User License Agreement", shown)
+        Assert.Contains("The license terms are not part of this source.", shown)
+    End Sub
+
 End Class

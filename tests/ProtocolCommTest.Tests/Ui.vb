@@ -43,6 +43,22 @@ Friend Module Ui
     End Function
 
     ''' <summary>
+    ''' Answers the next window of type T to open, as a user would, from a timer on this thread, so
+    ''' that it also works while a modal window runs.
+    ''' </summary>
+    Friend Sub Answer(Of T As Form)(ByVal reply As Action(Of T))
+        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        Dim look As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler look.Tick, Sub()
+                                  Dim opened As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso Not before.Contains(f))
+                                  If opened Is Nothing Then Exit Sub
+                                  look.Dispose()
+                                  reply(opened)
+                              End Sub
+        look.Start()
+    End Sub
+
+    ''' <summary>
     ''' The program's settings folder under the test run's HOME, emptied.
     ''' </summary>
     Friend Function EmptySettingsFolder() As String
