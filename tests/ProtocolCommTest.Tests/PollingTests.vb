@@ -8,7 +8,7 @@ Public Class PollingTests
     ''' Starts the stand-in with these registers, runs the steps as the program's UI thread and
     ''' stops the stand-in again.
     ''' </summary>
-    Private Shared Sub WithStandIn(ByVal registerLines As IEnumerable(Of String), ByVal steps As Action(Of Process))
+    Friend Shared Sub WithStandIn(ByVal registerLines As IEnumerable(Of String), ByVal steps As Action(Of Process))
         Dim registerFile As String = Path.GetTempFileName()
         File.WriteAllLines(registerFile, registerLines)
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ModbusStandIn.exe") & """ """ & registerFile & """")
@@ -37,7 +37,7 @@ Public Class PollingTests
         Return dir
     End Function
 
-    Private Shared Function Registers(ByVal unit As Integer, ByVal type As Short, ByVal lines As String) As List(Of String)
+    Friend Shared Function Registers(ByVal unit As Integer, ByVal type As Short, ByVal lines As String) As List(Of String)
         Dim table As New List(Of String)
         ' The FDC types read a block of holding registers at once: 0 to 99, or 0 to 79.
         Dim block As Integer = If(type = ControllerTypeEnum.FDC_MCT4, 100, If(type = ControllerTypeEnum.FDC_FDC4, 80, 0))
@@ -50,7 +50,7 @@ Public Class PollingTests
         Return table
     End Function
 
-    Private Const Protocol3 As String = "holding 1025 1|holding 17415 1805|holding 1032 0|holding 1033 0|holding 1034 0"
+    Friend Const Protocol3 As String = "holding 1025 1|holding 17415 1805|holding 1032 0|holding 1033 0|holding 1034 0"
 
     <Theory>
     <InlineData(0S, "holding 0 0|holding 1 1|input 0 392|input 1 0|input 2 0|input 3 -1", 200.0, 1S, 2S)>

@@ -15,6 +15,10 @@ Friend Module Ui
                                 Catch ex As Exception
                                     failure = ex
                                 End Try
+                                ' The next test starts with no window of this one left open.
+                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                    f.Dispose()
+                                Next
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
@@ -57,6 +61,50 @@ Friend Module Ui
                               End Sub
         look.Start()
     End Sub
+
+    ''' <summary>
+    ''' Clicks a row of a grid as a user would: its first cell becomes current and the grid raises
+    ''' its click event.
+    ''' </summary>
+    Friend Sub ClickRow(ByVal grid As DataGridView, ByVal row As Integer)
+        grid.CurrentCell = grid(0, row)
+        Raise(grid, "OnCellClick", New DataGridViewCellEventArgs(0, row))
+    End Sub
+
+    ''' <summary>
+    ''' Raises a control's event, through its protected On method, as the user's action would.
+    ''' </summary>
+    Friend Sub Raise(ByVal control As Control, ByVal onMethod As String, ByVal args As EventArgs)
+        control.GetType().GetMethod(onMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {args})
+    End Sub
+
+    ''' <summary>
+    ''' The message of the advise box the program opened last, read once the box is activated as
+    ''' a user's click does, and then closed with OK.
+    ''' </summary>
+    Friend Function TakeAdvice() As String
+        Dim advice As frmAdvise = Application.OpenForms.OfType(Of frmAdvise)().Last()
+        Raise(advice, "OnActivated", EventArgs.Empty)
+        Dim message As String = advice.lblFirst.Text
+        advice.cmdOK_0.PerformClick()
+        Return message
+    End Function
+
+    ''' <summary>
+    ''' Writes Ethernet settings and a network of controllers at 127.0.0.1 whose windows are shown,
+    ''' one a line of "name,address,comm status".
+    ''' </summary>
+    Friend Function WriteNetwork(ByVal ParamArray controllers() As String) As String
+        Dim dir As String = EmptySettingsFolder()
+        File.WriteAllText(Path.Combine(dir, ParmsFile), String.Join(vbCrLf, {"saved", "Ethernet", "3", "0", ""}))
+        Dim lines As New List(Of String) From {"-1", "0", "0", "0", "0", CStr(controllers.Length)}
+        For Each controller As String In controllers
+            Dim f() As String = controller.Split(","c)
+            lines.AddRange({f(0), "127.0.0.1," & f(1), "0", f(2), "0", "100", "10", "20", "200", "3"})
+        Next
+        File.WriteAllText(Path.Combine(dir, NetworkFile), String.Join(vbCrLf, lines) & vbCrLf)
+        Return Path.Combine(dir, NetworkFile)
+    End Function
 
     ''' <summary>
     ''' The program's settings folder under the test run's HOME, emptied.
