@@ -24,19 +24,6 @@ Public Class PollingTests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Writes the settings, Ethernet with the short timeout, and a network of one enabled
-    ''' controller at 127.0.0.1.
-    ''' </summary>
-    Private Shared Function WriteSettings(ByVal address As Short, ByVal type As Short) As String
-        Dim dir As String = EmptySettingsFolder()
-        File.WriteAllText(Path.Combine(dir, ParmsFile), String.Join(vbCrLf, {"saved", "Ethernet", "3", "0", ""}))
-        File.WriteAllText(Path.Combine(dir, NetworkFile), String.Join(vbCrLf,
-            {"-1", "0", "0", "0", "0", "1",
-             "Oven", "127.0.0.1," & address, "0", "1", "-1", "100", "0", "0", "200", CStr(type), ""}))
-        Return dir
-    End Function
-
     Friend Shared Function Registers(ByVal unit As Integer, ByVal type As Short, ByVal lines As String) As List(Of String)
         Dim table As New List(Of String)
         ' The FDC types read a block of holding registers at once: 0 to 99, or 0 to 79.
@@ -58,7 +45,7 @@ Public Class PollingTests
     <InlineData(4S, "holding 4 1|holding 35 2505|holding 71 2", 250.5, -1S, 1S)>
     <InlineData(5S, "holding 4 0|holding 5 0|holding 6 1|holding 64 43000|holding 69 39", 2300.1, 1S, 1S)>
     Public Sub PollingReadsEachControllerType(ByVal type As Short, ByVal lines As String, ByVal temperature As Double, ByVal unit As Short, ByVal sensor As Short)
-        WriteSettings(1, type)
+        WriteNetwork("Oven,1,1," & type)
         WithStandIn(Registers(1, type, lines),
                     Sub(standIn)
                         StartProgram()
@@ -75,7 +62,7 @@ Public Class PollingTests
 
     <Fact>
     Public Sub AUnitTheGatewayLacksStaysEnabledAndNeverComesOnline()
-        WriteSettings(9, ControllerTypeEnum.P3)
+        WriteNetwork("Oven,9,1,3")
         WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
                     Sub(standIn)
                         Dim advises As Integer = Application.OpenForms.OfType(Of frmAdvise)().Count()
@@ -88,18 +75,18 @@ Public Class PollingTests
 
     <Fact>
     Public Sub AMissingRegisterDisablesTheControllerAndSavesThat()
-        Dim dir As String = WriteSettings(1, ControllerTypeEnum.P3)
+        Dim network As String = WriteNetwork("Oven,1,1,3")
         WithStandIn(Registers(1, ControllerTypeEnum.P3, "holding 1025 1|holding 1032 0|holding 1033 0|holding 1034 0"),
                     Sub(standIn)
                         StartProgram()
                         Assert.True(PumpUntil(Function() ControlNetwork(0).Status.CommStatus = 0, 10))
-                        Assert.Equal("0", File.ReadAllLines(Path.Combine(dir, NetworkFile))(9))
+                        Assert.Equal("0", File.ReadAllLines(network)(9))
                     End Sub)
     End Sub
 
     <Fact>
     Public Sub AReplyLeftUnreadIsNotTakenAsTheAnswerToALaterRequest()
-        WriteSettings(1, ControllerTypeEnum.P3)
+        WriteNetwork("Oven,1,1,3")
         WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
                     Sub(standIn)
                         StartProgram()
@@ -116,7 +103,7 @@ Public Class PollingTests
 
     <Fact>
     Public Sub AnOnlineControllerDropsOfflineWhenTheGatewayStops()
-        WriteSettings(1, ControllerTypeEnum.P3)
+        WriteNetwork("Oven,1,1,3")
         WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
                     Sub(standIn)
                         StartProgram()

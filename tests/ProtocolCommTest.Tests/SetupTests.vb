@@ -53,7 +53,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub NetworkInsertEditAndDeleteFollowTheFileAndRefuseWhatTheyMust()
-        Dim network As String = WriteNetwork("Oven,1,0")
+        Dim network As String = WriteNetwork("Oven,1,0,3")
         Ui.Run(Sub()
                    StartProgram()
                    My.MyProject.Forms.frmMain.mnuWindowSetup.PerformClick()

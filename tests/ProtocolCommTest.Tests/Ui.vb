@@ -92,7 +92,7 @@ Friend Module Ui
 
     ''' <summary>
     ''' Writes Ethernet settings and a network of controllers at 127.0.0.1 whose windows are shown,
-    ''' one a line of "name,address,comm status".
+    ''' one a line of "name,address,comm status,controller type".
     ''' </summary>
     Friend Function WriteNetwork(ByVal ParamArray controllers() As String) As String
         Dim dir As String = EmptySettingsFolder()
@@ -100,7 +100,7 @@ Friend Module Ui
         Dim lines As New List(Of String) From {"-1", "0", "0", "0", "0", CStr(controllers.Length)}
         For Each controller As String In controllers
             Dim f() As String = controller.Split(","c)
-            lines.AddRange({f(0), "127.0.0.1," & f(1), "0", f(2), "0", "100", "10", "20", "200", "3"})
+            lines.AddRange({f(0), "127.0.0.1," & f(1), "0", f(2), "0", "100", "10", "20", "200", f(3)})
         Next
         File.WriteAllText(Path.Combine(dir, NetworkFile), String.Join(vbCrLf, lines) & vbCrLf)
         Return Path.Combine(dir, NetworkFile)

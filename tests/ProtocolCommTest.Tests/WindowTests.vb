@@ -5,7 +5,7 @@ Public Class WindowTests
 
     <Fact>
     Public Sub NetworkSummaryListsEachControllerAndBringsBackWindows()
-        WriteNetwork("Line A,1,1", "Line B,2,0")
+        WriteNetwork("Line A,1,1,3", "Line B,2,0,3")
         PollingTests.WithStandIn(PollingTests.Registers(1, ControllerTypeEnum.P3, PollingTests.Protocol3),
             Sub(standIn)
                 StartProgram()
@@ -34,7 +34,7 @@ Public Class WindowTests
 
     <Fact>
     Public Sub FileExitAsksThenSavesTheWindowsAndCloses()
-        Dim network As String = WriteNetwork("Line A,1,0")
+        Dim network As String = WriteNetwork("Line A,1,0,3")
         Ui.Run(Sub()
                    StartProgram()
                    Dim main As frmMain = My.MyProject.Forms.frmMain
