@@ -109,7 +109,7 @@ Public Class MBTCPClient
     End Property
 
     Public Sub CCAdd()
-        If _controlcount <= 65535 Then _controlcount += 1
+        If _controlcount < 65535 Then _controlcount += 1
     End Sub
 
     Public Sub CCSub()
@@ -124,12 +124,16 @@ Public Class MBTCPClient
 
     Public Sub Connect(ByVal ip As String)
         Try
+            ' A socket that is not connected, after a failed or dropped link or while a connect
+            ' is pending, cannot connect again, so it is closed and made anew.
+            If tcpSock IsNot Nothing AndAlso Not tcpSock.Connected Then
+                tcpSock.Close()
+                tcpSock = Nothing
+            End If
             ' Create the TCP socket
             If tcpSock Is Nothing Then
                 'Get the server ip address from the parmameter
                 SERVER_IP_ADDRESS = IPAddress.Parse(ip)
-                ' The socket and its options are created only once; later calls reuse that socket
-                ' and only reconnect.
                 tcpSock = New Socket(SERVER_IP_ADDRESS.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
 
                 'Set socket options for timeouts and debug
@@ -287,11 +291,16 @@ Public Class MBTCPClient
                     'Returns number of bytes read
                     'Loads the buffer
                     recLen = tcpSock.Receive(tcpSockBuff, 0, len, SocketFlags.None)
+                    ' A reply split across TCP segments comes in several reads; only a closed
+                    ' link (a read of 0) leaves the rest of rcvdData zero.
+                    Dim moreLen As Integer = recLen
+                    Do While moreLen > 0 And recLen < len
+                        moreLen = tcpSock.Receive(tcpSockBuff, recLen, len - recLen, SocketFlags.None)
+                        recLen += moreLen
+                    Loop
 
                     'Stores return data to a reference byte(rcvData)
                     ReDim rcvdData(len - 1)
-                    ' A single Receive may return fewer than len bytes, and the rest of rcvdData
-                    ' stays zero.
                     Array.Copy(tcpSockBuff, rcvdData, Convert.ToInt32(recLen))
 
                     'Displays received data
@@ -343,8 +352,8 @@ Public Class MBTCPClient
 
         'If rcvData is nothing, Return empty ""
         If IsNothing(rcvData) Then Return ""
-        ' A short read still yields seven bytes padded with zeros, so this only catches the empty
-        ' array from an error or a closed socket.
+        ' A read cut short by a closed link still yields seven bytes padded with zeros, so this
+        ' only catches the empty array from an error or a closed socket.
         If rcvData.Length < 7 Then Return ""
 
         'Byte swap the 4,5 Message bytes

@@ -159,7 +159,7 @@ Public Module Main_bas
 
 
         ' Example: 3725 seconds gives "01:02:05". Format rounds fractional seconds.
-        If MyTime > 3600 Then        'MyTime is some number of seconds
+        If MyTime > 3599 Then        'MyTime is some number of seconds
             theTime = Format(CLng(MyTime) \ 3600, "00") & ":"
             s = MyTime Mod 3600
         Else
@@ -399,6 +399,8 @@ Public Module Main_bas
         If File.Exists(rootDir & "\" & NetworkFile) Then
             myFile = rootDir & "\" & NetworkFile
         End If
+        ' An empty or unreadable file is taken as no file.
+        If myFile <> "" AndAlso ReadTextFile(myFile).Trim = "" Then myFile = ""
 
         If myFile <> "" Then
 
@@ -610,7 +612,7 @@ Public Module Main_bas
             If frmComm.comMain.IsOpen Then
                 frmComm.comMain.Close()
             End If
-            For i As Integer = 1 To ControlCount - 1
+            For i As Integer = 0 To ControlCount - 1
                 If ControlNetwork(i).MBTCP IsNot Nothing Then
                     ControlNetwork(i).MBTCP.Dispose()
                 End If
@@ -648,6 +650,7 @@ Public Module Main_bas
                         CharTime = 1S
                         frmComm.comMain.BaudRate = 38400
                     Case 5
+                        CharTime = 1S
                         frmComm.comMain.BaudRate = 57600
                     Case 6
                         CharTime = 1S
@@ -959,11 +962,11 @@ Public Module Main_bas
         NewName = ""
         For i = 1 To Len(InName)
             C = Mid(InName, i, 1)
-            ' Keeps printable ASCII from "!" to "~" except \ ? : * < > |. Spaces and all other
-            ' characters become "_", so the length never changes. For example, "a b:c" becomes
-            ' "a_b_c".
-            If C <> "\" And C <> "?" And C <> ":" And C <> "*" And _
-                C <> "<" And C <> ">" And C <> "|" And _
+            ' Keeps printable ASCII from "!" to "~" except \ / ? : * < > | and ". Spaces and all
+            ' other characters become "_", so the length never changes. For example, "a b:c"
+            ' becomes "a_b_c".
+            If C <> "\" And C <> "/" And C <> "?" And C <> ":" And C <> "*" And _
+                C <> "<" And C <> ">" And C <> "|" And C <> Chr(34) And _
                 (C >= "!" And C <= Chr(&H7E)) Then
                 NewName = NewName & C
             Else

@@ -295,6 +295,9 @@ Public Class frmComm
 
         'One Time Initialization Section
 
+        ' The form is never shown, so its handle is made here, on the UI thread, for
+        ' comMain_DataReceived to hand the port's bytes on to this thread.
+        If Not IsHandleCreated Then CreateHandle()
         tmrPoll.Enabled = False
         tmrCommLoop.Enabled = False
         tmrOffDelay.Enabled = False
@@ -840,9 +843,14 @@ Public Class frmComm
 
     ''' <summary>
     ''' Bytes accumulate in RxMessage across events until a whole frame is present. Bytes received
-    ''' while no request is waiting are dropped.
+    ''' while no request is waiting are dropped. The port raises this on a worker thread, so it is
+    ''' run again on the UI thread, which owns RxMessage, the flags and the timers.
     ''' </summary>
     Private Sub comMain_DataReceived(ByVal sender As System.Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles comMain.DataReceived
+        If InvokeRequired Then
+            BeginInvoke(New IO.Ports.SerialDataReceivedEventHandler(AddressOf comMain_DataReceived), sender, e)
+            Exit Sub
+        End If
         'Do until all characters have been read
         NewBuffer = ""
         Dim DebugBuffer As String = ""

@@ -254,8 +254,10 @@ Public Class frmMain
 
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
         '
-        ' bring up the About Box
+        ' bring up the About Box; the start-up one, an MDI child, can't be shown modally, so it
+        ' goes and a new one comes up
         '
+        If AboutBox.Visible Then AboutBox.Dispose()
         AboutBox.ShowDialog()
     End Sub
     Public Sub MinimizeWindowOnStatusBar(ByVal ChildForm As Form)

@@ -181,8 +181,8 @@ Public Class frmNetSummary
     Private Sub grdNetSummary_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles grdNetSummary.CellMouseDoubleClick
         ' Move to corresponding window
         If e.ColumnIndex = 0 And ControlNetwork IsNot Nothing Then
-            ' A RowIndex of -1 is the header row.
-            If e.RowIndex >= 0 Then
+            ' A RowIndex of -1 is the header row; rows from ControlCount on hold no controller.
+            If e.RowIndex >= 0 And e.RowIndex < ControlCount Then
                 CWindow(ControlNetwork(e.RowIndex).WIndex).Show()
             End If
         End If

@@ -217,7 +217,7 @@ Partial Class frmSetUnit
         '
         'frmSetUnit
         '
-        Me.AcceptButton = Me.cmdCancel
+        Me.AcceptButton = Me.cmdSet
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control

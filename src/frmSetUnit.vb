@@ -195,16 +195,19 @@ Public Class frmSetUnit
                     InitNewController(ControlCount)
 
                     If GridRow < ControlCount - 1 Then ' ControlCount has been incremented already
-                        ' Every existing client is disposed before the shift, on Ethernet or
-                        ' serial alike. On Ethernet, the loop after the shift assigns new clients.
+                        ' Every existing client is disposed and dropped before the shift, on
+                        ' Ethernet or serial alike. On Ethernet, the loop after the shift assigns
+                        ' new clients.
                         For j = 0 To ControlCount - 2
                             If Use_Ethernet Then
                                 If (Not (ControlNetwork(j).MBTCP Is Nothing)) Then
                                     ControlNetwork(j).MBTCP.Dispose()
+                                    ControlNetwork(j).MBTCP = Nothing
                                 End If
                             Else
                                 If (Not (ControlNetwork(j).MBTCP Is Nothing)) Then
                                     ControlNetwork(j).MBTCP.Dispose()
+                                    ControlNetwork(j).MBTCP = Nothing
                                 End If
                             End If
                         Next
@@ -337,8 +340,13 @@ Public Class frmSetUnit
                                 ControlNetwork(GridRow).MBTCP = New MBTCPClient(txtIP.Text)
                             End If
                         Else
-                            If Not IsNothing(ControlNetwork(GridRow).IP) Then
-                                ControlNetwork(GridRow).MBTCP.Dispose()
+                            ' A client shared with other controllers only loses this user.
+                            If Not IsNothing(ControlNetwork(GridRow).MBTCP) Then
+                                If ControlNetwork(GridRow).MBTCP.ControlCount > 1 Then
+                                    ControlNetwork(GridRow).MBTCP.CCSub()
+                                Else : ControlNetwork(GridRow).MBTCP.Dispose()
+                                End If
+                                ControlNetwork(GridRow).MBTCP = Nothing
                             End If
                             ControlNetwork(GridRow).IP = "0.0.0.0"
                         End If

@@ -78,7 +78,7 @@ Public Class frmSetup
         '---------------------------------------------------
         'Setting up summary table
         '---------------------------------------------------
-        grdSummary.RowCount = CInt(Coerce(ControlNetwork.Length + 1, 8, 32))
+        grdSummary.RowCount = CInt(Coerce(If(ControlNetwork Is Nothing, 0, ControlNetwork.Length) + 1, 8, 32))
         grdSummary.ReadOnly = True
         grdSummary.ColumnCount = 5
         grdSummary.Columns(0).Name = "Name"
@@ -214,13 +214,6 @@ Public Class frmSetup
                 optParity_2.Checked = True
         End Select
 
-        'Time to check to see if anything changed!  Also restore null settings
-        cmdAccept.Enabled = dirty
-        ' These two run after every button has been set, so the Changed handlers that fire when
-        ' FormInit is False cannot leave Accept or Restore enabled. Accept stays on only when the
-        ' baud rate had to fall back.
-        cmdRestore.Enabled = False
-
         ' Only exactly 50 counts as the short timeout. Any other stored value is replaced with
         ' 1000 and shown as long, without enabling Accept.
         If BaseTOInterval = 50 Then
@@ -229,6 +222,13 @@ Public Class frmSetup
             BaseTOInterval = (1000)
             chkExtTO.CheckState = CheckState.Checked
         End If
+
+        'Time to check to see if anything changed!  Also restore null settings
+        cmdAccept.Enabled = dirty
+        ' These two run after every button has been set, so the Changed handlers that fire when
+        ' FormInit is False cannot leave Accept or Restore enabled. Accept stays on only when the
+        ' baud rate had to fall back.
+        cmdRestore.Enabled = False
 
     End Sub
 
@@ -454,10 +454,12 @@ Public Class frmSetup
                     If Use_Ethernet Then
                         If ControlNetwork(cdx).MBTCP IsNot Nothing Then
                             ControlNetwork(cdx).MBTCP.Dispose()
+                            ControlNetwork(cdx).MBTCP = Nothing
                         End If
                     Else
                         If ControlNetwork(cdx).MBTCP IsNot Nothing Then
                             ControlNetwork(cdx).MBTCP.Dispose()
+                            ControlNetwork(cdx).MBTCP = Nothing
                         End If
                     End If
                 Next

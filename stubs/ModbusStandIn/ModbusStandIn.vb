@@ -6,9 +6,12 @@
 ' registers, and function 6 stores a holding register and echoes the request. A register that the
 ' file lacks gives exception 2, a unit that it lacks exception 11 (gateway target failed to
 ' respond), and any other function exception 1. Every answer carries the request's transaction ID.
+' With "split" after the file name, each reply goes out in two pieces, its last byte 300 ms after
+' the rest, as a reply split across TCP segments arrives.
 Module ModbusStandIn
 
     Private registerFile As String
+    Private splitReplies As Boolean
     Private readTime As DateTime
     Private registers As New Dictionary(Of String, Integer)
     Private units As New HashSet(Of Integer)
@@ -16,6 +19,7 @@ Module ModbusStandIn
 
     Sub Main(ByVal args() As String)
         registerFile = args(0)
+        splitReplies = args.Length > 1 AndAlso args(1) = "split"
         Dim listener As New TcpListener(IPAddress.Loopback, 502)
         listener.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         listener.Start()
@@ -51,7 +55,13 @@ Module ModbusStandIn
                     frame(5) = CByte((reply.Length + 1) Mod 256)
                     frame(6) = header(6)
                     reply.CopyTo(frame, 7)
-                    stream.Write(frame, 0, frame.Length)
+                    If splitReplies Then
+                        stream.Write(frame, 0, frame.Length - 1)
+                        Thread.Sleep(300)
+                        stream.Write(frame, frame.Length - 1, 1)
+                    Else
+                        stream.Write(frame, 0, frame.Length)
+                    End If
                 Loop
             Catch ex As IOException
             End Try

@@ -6,12 +6,12 @@ Public Class PollingTests
 
     ''' <summary>
     ''' Starts the stand-in with these registers, runs the steps as the program's UI thread and
-    ''' stops the stand-in again.
+    ''' stops the stand-in again. A mode of "split" has it send each reply in two pieces.
     ''' </summary>
-    Friend Shared Sub WithStandIn(ByVal registerLines As IEnumerable(Of String), ByVal steps As Action(Of Process))
+    Friend Shared Sub WithStandIn(ByVal registerLines As IEnumerable(Of String), ByVal steps As Action(Of Process), Optional ByVal mode As String = "")
         Dim registerFile As String = Path.GetTempFileName()
         File.WriteAllLines(registerFile, registerLines)
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ModbusStandIn.exe") & """ """ & registerFile & """")
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ModbusStandIn.exe") & """ """ & registerFile & """ " & mode)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         Dim standIn As Process = Process.Start(info)
@@ -57,6 +57,30 @@ Public Class PollingTests
                         Assert.Equal(unit, ControlNetwork(0).Status.ProcessUnit)
                         Assert.Equal(temperature, ControlNetwork(0).Data.ProcPV, 2)
                         Assert.Equal(sensor, ControlNetwork(0).Data.ProcPVStatus)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AReplyThatArrivesInPiecesIsReadWhole()
+        WriteNetwork("Oven,1,1,3")
+        WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
+                    Sub(standIn)
+                        StartProgram()
+                        PumpUntil(Function() ControlNetwork(0).Status.ProcessUnit = 1 AndAlso ControlNetwork(0).Data.ProcPV = 180.5, 10)
+                        Assert.Equal(1S, ControlNetwork(0).Status.ProcessUnit)
+                        Assert.Equal(180.5, ControlNetwork(0).Data.ProcPV)
+                    End Sub, "split")
+    End Sub
+
+    <Fact>
+    Public Sub AClientThatFoundNoGatewayConnectsWhenAskedAgain()
+        Dim client As New MBTCPClient("127.0.0.1")
+        Assert.False(client.GetStatus())
+        WithStandIn(Registers(1, ControllerTypeEnum.P3, Protocol3),
+                    Sub(standIn)
+                        client.Connect("127.0.0.1")
+                        Assert.True(PumpUntil(Function() client.GetStatus(), 2))
+                        client.Dispose()
                     End Sub)
     End Sub
 

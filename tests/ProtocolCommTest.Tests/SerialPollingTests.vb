@@ -38,6 +38,18 @@ Public Class SerialPollingTests
                        Assert.True(field("GotException"))
                        Assert.False(field("GotReply"))
                        Assert.Equal(2S, field("LastException"))
+
+                       ' The port raises its event on a worker thread; the reply is taken on the UI thread.
+                       UpAndRunning = False
+                       comm.Init(False)
+                       GetType(frmComm).GetField("RxMessage", flags).SetValue(comm, Frame("01 03 02 00 01 79 84"))
+                       GetType(frmComm).GetField("SentRequest", flags).SetValue(comm, True)
+                       Dim port As New Thread(Sub() GetType(frmComm).GetMethod("comMain_DataReceived", flags).Invoke(comm, {comm.comMain, Nothing}))
+                       port.Start()
+                       port.Join()
+                       Assert.False(field("GotReply"))
+                       Application.DoEvents()
+                       Assert.True(field("GotReply"))
                    End Using
                End Sub)
     End Sub

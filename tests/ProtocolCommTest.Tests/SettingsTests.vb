@@ -40,6 +40,25 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyNetworkFileGivesTheDefaultController()
+        Dim dir As String = EmptySettingsFolder()
+        File.WriteAllText(Path.Combine(dir, NetworkFile), "")
+        Ui.Run(Sub()
+                   rootDir = dir
+                   ControlNetwork = Nothing
+                   CWindow = Nothing
+                   LoadNetwork()
+                   Assert.Equal(1, ControlCount)
+               End Sub)
+        Assert.Equal("1", File.ReadAllLines(Path.Combine(dir, NetworkFile))(5))
+    End Sub
+
+    <Fact>
+    Public Sub LegalizeReplacesWhatAFileNameCannotHold()
+        Assert.Equal("Oven_1_a_b_c_d_e_f_g_h_i", Legalize("Oven 1\a/b:c*d?e""f<g>h|i"))
+    End Sub
+
+    <Fact>
     Public Sub NetworkRoundTripSharesOneGatewayAndReadsABareAddress()
         Dim dir As String = EmptySettingsFolder()
         Ui.Run(Sub()

@@ -38,11 +38,11 @@ Public Class SetupTests
     ''' Fills frmSetUnit as a user would and answers Yes to its question; a dialog that Set leaves
     ''' open is cancelled.
     ''' </summary>
-    Private Shared Sub SetUnit(ByVal name As String, ByVal enable As Boolean)
+    Private Shared Sub SetUnit(ByVal name As String, ByVal enable As Boolean, Optional ByVal ip As String = "127.0.0.1")
         Answer(Of frmSetUnit)(Sub(unit)
                                   unit.txtName.Text = name
                                   unit.scrAddress.Value = 2
-                                  unit.txtIP.Text = "127.0.0.1"
+                                  unit.txtIP.Text = ip
                                   unit.ComboCntrlerType.SelectedIndex = 1
                                   unit.chkEnableComm.Checked = enable
                                   Answer(Of frmAdvise)(Sub(query) query.cmdOK_1.PerformClick())
@@ -95,6 +95,55 @@ Public Class SetupTests
                    Assert.Equal({"1", "Oven"}, {saved(5), saved(6)})
                    Assert.Equal(16, saved.Length)
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SetupOpensBeforeAnyNetworkIsLoaded()
+        Ui.Run(Sub()
+                   ControlNetwork = Nothing
+                   Dim setup As New frmSetup()
+                   setup.Show()
+                   Assert.Equal(8, setup.grdSummary.RowCount)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InsertEditAndDeleteKeepTheClientOfControllersOnOneGateway()
+        WriteNetwork("Oven,1,0,3", "Line B,3,0,3")
+        PollingTests.WithStandIn(PollingTests.Registers(1, ControllerTypeEnum.P3, PollingTests.Protocol3),
+            Sub(standIn)
+                StartProgram()
+                Dim main As frmMain = My.MyProject.Forms.frmMain
+                main.mnuWindowSetup.PerformClick()
+                Dim setup As frmSetup = My.MyProject.Forms.frmSetup
+
+                ClickRow(setup.grdSummary, 0)
+                SetUnit("Line A", False)
+                setup.cmdInsert.PerformClick()
+                Assert.Equal({"Line A", "Oven", "Line B"}, ControlNetwork.Select(Function(c) c.Name))
+                Assert.Same(ControlNetwork(1).MBTCP, ControlNetwork(2).MBTCP)
+                Assert.True(PumpUntil(Function() ControlNetwork(1).MBTCP.GetStatus(), 2))
+
+                ' A summary closed while a controller is deleted keeps its row, and a double-click
+                ' on that row opens nothing.
+                main.NetworkSummaryToolStripMenuItem.PerformClick()
+                Dim summary As frmNetSummary = My.MyProject.Forms.frmNetSummary
+                summary.Close()
+                ClickRow(setup.grdSummary, 0)
+                Answer(Of frmAdvise)(Sub(query) query.cmdOK_1.PerformClick())
+                setup.cmdDelete.PerformClick()
+                Assert.Same(ControlNetwork(0).MBTCP, ControlNetwork(1).MBTCP)
+                Assert.True(PumpUntil(Function() ControlNetwork(0).MBTCP.GetStatus(), 2))
+                main.NetworkSummaryToolStripMenuItem.PerformClick()
+                Raise(summary.grdNetSummary, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, 2, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+
+                ClickRow(setup.grdSummary, 0)
+                SetUnit("Oven", False, "0.0.0.0")
+                setup.cmdEdit.PerformClick()
+                Assert.Equal(1US, ControlNetwork(1).MBTCP.ControlCount)
+                Assert.True(ControlNetwork(1).MBTCP.GetStatus())
+                Assert.Null(ControlNetwork(0).MBTCP)
+            End Sub)
     End Sub
 
 End Class

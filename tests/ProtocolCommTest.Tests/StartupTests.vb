@@ -16,6 +16,21 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub HelpAboutWhileTheSplashIsUpShowsTheAboutBox()
+        EmptySettingsFolder()
+        Dim license As Boolean = False
+        Ui.Run(Sub()
+                   StartProgram()
+                   Answer(Of AboutBox)(Sub(about)
+                                           license = about.Modal AndAlso about.Button1.Visible
+                                           about.OKButton.PerformClick()
+                                       End Sub)
+                   My.MyProject.Forms.frmMain.AboutToolStripMenuItem.PerformClick()
+               End Sub)
+        Assert.True(license)
+    End Sub
+
+    <Fact>
     Public Sub OnceRunningTheAboutBoxOffersTheLicenseAndShowsIt()
         EmptySettingsFolder()
         Dim shown As String = Nothing
