@@ -398,13 +398,13 @@ Public Module Main_bas
 
         If File.Exists(rootDir & "\" & NetworkFile) Then
             myFile = rootDir & "\" & NetworkFile
+            sr = ReadTextFile(myFile)
+            ' An empty or unreadable file is taken as no file.
+            If sr.Trim = "" Then myFile = ""
         End If
-        ' An empty or unreadable file is taken as no file.
-        If myFile <> "" AndAlso ReadTextFile(myFile).Trim = "" Then myFile = ""
 
         If myFile <> "" Then
 
-            sr = ReadTextFile(myFile)
             lines = sr.Split(Chr(13))
             NSWinStatus = CShort(lines(0).Trim)
             NSWinTop = CInt(lines(1).Trim)
