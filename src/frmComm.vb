@@ -163,7 +163,7 @@ Public Class frmComm
         Dim CRCBytes As Short
 
         Select Case ControlNetwork(CurrentTransaction.Control).ControllerType
-            Case 0 ' PPN
+            Case ControllerTypeEnum.P_PLUS
                 Select Case CurrentTransaction.Type
                     Case TransactionTypes.TT_SetMBPassword
                         SentFunction = MBFunctionCodes.FC_WriteSingleRegister
@@ -204,9 +204,9 @@ Public Class frmComm
                     Chr(Int(NumberRegisters / 256)) + _
                     Chr(NumberRegisters - Int(NumberRegisters / 256) * 256)
                 End If
-            Case 3 'MCC
+            Case ControllerTypeEnum.P3
                 Select Case CurrentTransaction.Type
-                    Case TransactionTypeMCT.GetData
+                    Case TransactionTypes3.TT_GetUnits
                         SentFunction = MBFunctionCodes.FC_ReadHoldingRegister
                         ' Encoded high byte first: 1025 gives 04h 01h, and 17415 below gives 44h
                         ' 07h.
@@ -233,9 +233,9 @@ Public Class frmComm
                 Chr(StartAddr - Int(StartAddr / 256) * 256) + _
                 Chr(Int(NumberRegisters / 256)) + _
                 Chr(NumberRegisters - Int(NumberRegisters / 256) * 256)
-            Case 4 'FDC100            
+            Case ControllerTypeEnum.FDC_MCT4
                 Select Case CurrentTransaction.Type
-                    Case 0
+                    Case TransactionTypeMCT.GetData
                         SentFunction = MBFunctionCodes.FC_ReadHoldingRegister
                         StartAddr = 0
                         NumberRegisters = 100
@@ -248,9 +248,9 @@ Public Class frmComm
                 Chr(StartAddr - Int(StartAddr / 256) * 256) + _
                 Chr(Int(NumberRegisters / 256)) + _
                 Chr(NumberRegisters - Int(NumberRegisters / 256) * 256)
-            Case 5 'IDRC
+            Case ControllerTypeEnum.FDC_FDC4
                 Select Case CurrentTransaction.Type
-                    Case 0
+                    Case TransactionType_FDC100.GetData
                         SentFunction = MBFunctionCodes.FC_ReadHoldingRegister
                         StartAddr = 0
                         NumberRegisters = 80
@@ -374,7 +374,7 @@ Public Class frmComm
                         ' still reset to Ready below and polling continues.
                         If ControlNetwork(PollControl).Status.CommStatus > 0 Then
                             Select Case ControlNetwork(PollControl).ControllerType
-                                Case 0 'PPN
+                                Case ControllerTypeEnum.P_PLUS
 
                                     Select Case CurrentTransaction.Type
                                         Case TransactionTypes.TT_SetMBPassword
@@ -440,9 +440,9 @@ Public Class frmComm
                                             Retries = 0
                                     End Select
 
-                                Case 3 'MCC
+                                Case ControllerTypeEnum.P3
                                     Select Case CurrentTransaction.Type
-                                        Case TransactionTypeMCT.GetData
+                                        Case TransactionTypes3.TT_GetUnits
                                             Select Case MsgWordVal(RxMessage, 4)
                                                 Case 1
                                                     ControlNetwork(PollControl).Status.ProcessUnit = 1
@@ -480,10 +480,10 @@ Public Class frmComm
                                             Retries = 0
                                     End Select
 
-                                Case 4 'FDC100
+                                Case ControllerTypeEnum.FDC_MCT4
                                     Dim offset As Short = 4
                                     Select Case CurrentTransaction.Type
-                                        Case TransactionType_FDC100.GetData
+                                        Case TransactionTypeMCT.GetData
 
                                             If ControlNetwork(PollControl).Status.CommStatus < 4 Then
                                                 UpdateCtrlCommStat(PollControl, 3, ControlNetwork(PollControl).Status.DatalogFlag)
@@ -514,12 +514,12 @@ Public Class frmComm
                                             Retries = 0
                                     End Select
 
-                                Case 5 'IDRC
+                                Case ControllerTypeEnum.FDC_FDC4
 
 
                                     Dim offset As Short = 4
                                     Select Case CurrentTransaction.Type
-                                        Case 0
+                                        Case TransactionType_FDC100.GetData
                                             If ControlNetwork(PollControl).Status.CommStatus < 4 Then
                                                 UpdateCtrlCommStat(PollControl, 3, ControlNetwork(PollControl).Status.DatalogFlag)
                                                 Exception11NotifySet(PollControl) = False
@@ -685,18 +685,18 @@ Public Class frmComm
                     If PollControl >= ControlCount Then PollControl = 0
                     If ControlNetwork(PollControl).Status.CommStatus > 0 Then
                         Select Case ControlNetwork(PollControl).ControllerType
-                            Case 0 'PPN
+                            Case ControllerTypeEnum.P_PLUS
                                 CurrentTransaction.Type = TransactionTypes.TT_SetMBPassword
                                 Retries = 0
-                            Case 3 'MCC
+                            Case ControllerTypeEnum.P3
+                                CurrentTransaction.Type = TransactionTypes3.TT_GetUnits
+                                Retries = 0
+                            Case ControllerTypeEnum.FDC_MCT4
                                 CurrentTransaction.Type = TransactionTypeMCT.GetData
                                 Retries = 0
-                            Case 4 'FDC100
-                                CurrentTransaction.Type = TransactionType_FDC100.GetData
-                                Retries = 0
-                            Case 5 'IDRC
+                            Case ControllerTypeEnum.FDC_FDC4
 
-                                CurrentTransaction.Type = 0
+                                CurrentTransaction.Type = TransactionType_FDC100.GetData
                                 Retries = 0
                         End Select
                     End If
