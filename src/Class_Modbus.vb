@@ -259,12 +259,6 @@ Public Class MBTCPClient
                 ' tell whether anything went out; the TID is already queued either way.
                 tcpSock.Send(data, 0, data.Length, System.Net.Sockets.SocketFlags.None)
 
-                Dim out As String = "Tx "
-                'Show the written data
-                For i As Integer = 0 To data.Length - 1
-                    out &= Hex(data(i)) & " "
-                Next i
-
             Catch ex As Exception
                 'Nothing will Tx, but we will allow the communication loop to try again   
             End Try
@@ -281,9 +275,6 @@ Public Class MBTCPClient
 
         Dim recLen As Integer
         Dim rcvdData As Byte()
-        Dim out As String
-
-        out = "Rx "
 
         If Not IsNothing(tcpSock) Then
             If tcpSock.Connected Then
@@ -302,12 +293,6 @@ Public Class MBTCPClient
                     'Stores return data to a reference byte(rcvData)
                     ReDim rcvdData(len - 1)
                     Array.Copy(tcpSockBuff, rcvdData, Convert.ToInt32(recLen))
-
-                    'Displays received data
-                    For x As Integer = 0 To recLen - 1
-                        out &= Hex(rcvdData(x)) & " "
-                    Next x
-
 
                     'Returns the received data to caller
                     ReadSyncData = rcvdData

@@ -41,7 +41,6 @@ Public Class frmComm
     End Structure
 
     Dim CurrentTransaction As PPNTransaction
-    Private debugAddress As String = ""
     Private NewBuffer As String
 
 
@@ -151,11 +150,6 @@ Public Class frmComm
     Private Sub BuildTxMsg()
 
         SentAddress = ControlNetwork(CurrentTransaction.Control).Address
-        If Use_Ethernet = True Then
-            debugAddress = ControlNetwork(CurrentTransaction.Control).IP & ":" & SentAddress
-        Else
-            debugAddress = CStr(SentAddress)
-        End If
         Dim StartAddr As Integer
         Dim NumberRegisters As Integer
         Dim CRCLo As Byte
@@ -750,11 +744,9 @@ Public Class frmComm
                     ' Transmit the message here
                     Dim tx(100) As Byte
                     Dim c() As Char = TxMessage.ToCharArray
-                    Dim DebugBuffer As String = ""
                     For inx As Integer = 0 To TxMessage.Length - 1
                         Dim bytt As Integer = Asc(c(inx))
                         tx(inx) = bytt
-                        DebugBuffer = DebugBuffer & Hex(bytt) & " "
                     Next
 
                     If Use_Ethernet Then
@@ -835,9 +827,6 @@ Public Class frmComm
             GotException = False
             SentRequest = False
         End If
-        If GotTimeout Then
-
-        End If
 
     End Sub
 
@@ -853,13 +842,11 @@ Public Class frmComm
         End If
         'Do until all characters have been read
         NewBuffer = ""
-        Dim DebugBuffer As String = ""
         Try
             Do While comMain.BytesToRead > 0
                 'Incoming character is converted to character from numeric value
                 Dim NewChar As Byte = comMain.ReadByte
                 NewBuffer = NewBuffer & Chr(NewChar)
-                DebugBuffer = DebugBuffer & Hex(NewChar) & " "
             Loop
         Catch ex As Exception
         End Try
@@ -982,12 +969,6 @@ Public Class frmComm
                 End If
 
                 If Not IsNothing(RxMessage) Then
-                    Dim c() As Char = RxMessage.ToCharArray
-                    Dim DebugBuffer As String = ""
-                    For inx As Integer = 0 To RxMessage.Length - 1
-                        Dim bytt As Integer = Asc(c(inx))
-                        DebugBuffer = DebugBuffer & Hex(bytt) & " "
-                    Next
                     ProcessReply(1, RxMessage)
                 End If
 
@@ -1028,9 +1009,6 @@ Public Class frmComm
                                     GotTimeout = False
                                     SentRequest = False
                                     Exit Sub
-                                Else
-                                    ReplyLen = ReplyLen + 1
-                                    ReplyLen = ReplyLen - 1
                                 End If
                             End If
                         End If
