@@ -25,12 +25,6 @@ Public NotInheritable Class AboutBox
     ''' <param name="sender">Object sender</param>
     ''' <param name="e">Event parameters</param>
     Private Sub AboutBox1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Check for a valid title
-        If My.Application.Info.Title <> "" Then
-            Dim tmp = My.Application.Info.Title
-        Else      ' Fall back on the executable file name
-            System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
-        End If
         ' Setup the form based on our needs
         Me.Text = "About"
         Me.LabelProductName.Text = SystemModel & " Software"

@@ -292,7 +292,7 @@ Public Class MBTCPClient
 
                     'Stores return data to a reference byte(rcvData)
                     ReDim rcvdData(len - 1)
-                    Array.Copy(tcpSockBuff, rcvdData, Convert.ToInt32(recLen))
+                    Array.Copy(tcpSockBuff, rcvdData, recLen)
 
                     'Returns the received data to caller
                     ReadSyncData = rcvdData
@@ -329,7 +329,7 @@ Public Class MBTCPClient
 
     'Rx modbus message
     Public Function RxMBMessage() As String
-        Dim rcvData As Byte() = New Byte(6) {}
+        Dim rcvData As Byte()
         Dim MBTCP_Len As Byte() = New Byte(1) {}
 
         'Get 7-byte MODBUS TCP message header from ReadSyncData(ByVal len,ByVal bufClear)
@@ -367,11 +367,8 @@ Public Class MBTCPClient
                     MBTCP_ExpectedTID.Clear()
                     Return ""
                 End If
-                ' TID is reused here to hold the payload byte count.
-                TID = CUShort(headerLen - 1)
-
                 'Get the additional payload bytes
-                Dim rcvData2 As Byte() = ReadSyncData(Convert.ToInt16(TID), True)
+                Dim rcvData2 As Byte() = ReadSyncData(headerLen - 1, True)
 
                 'Copy the bytes into the byte array
                 Dim rcvDataAll(rcvData.Length + rcvData2.Length - 1) As Byte       'Byte array containing the Message Header and Payload data 

@@ -414,7 +414,7 @@ Public Module Main_bas
 
             sNewAdd = CShort(lines(5).Trim)
             If lines.Length > 7 Then
-                sNewAdd = CShort(0)
+                sNewAdd = 0
 
                 ' Records start after the five window lines and the count line. Each pass consumes
                 ' exactly ten lines in SaveNetwork's order.
@@ -464,11 +464,11 @@ Public Module Main_bas
                             If Val(sParms(0)) > 0 And Val(sParms(0)) <= 247 Then
                                 ControlNetwork(sNewAdd).Address = CShort(Val(sParms(0)))
                             Else
-                                ControlNetwork(sNewAdd).Address = CShort(1)
+                                ControlNetwork(sNewAdd).Address = 1
                             End If
                         Else
                             ControlNetwork(sNewAdd).IP = "0.0.0.0"
-                            ControlNetwork(sNewAdd).Address = CShort(1)
+                            ControlNetwork(sNewAdd).Address = 1
                         End If
 
                         ' Controllers at the same IP share one MBTCPClient. CCAdd counts each
@@ -500,7 +500,7 @@ Public Module Main_bas
                         End If
                     Else
                         ControlNetwork(sNewAdd).IP = "0.0.0.0"
-                        ControlNetwork(sNewAdd).Address = CShort(1)
+                        ControlNetwork(sNewAdd).Address = 1
                     End If
 
                     ControlNetwork(sNewAdd).Password = sPassword
@@ -528,9 +528,9 @@ Public Module Main_bas
     ''' must be usable at this point.
     ''' </summary>
     Public Sub CreateDefaultController()
-        Call InitNewController(CShort(0))
+        Call InitNewController(0)
         ControlNetwork(0).Name = ""
-        ControlNetwork(0).Address = CShort(1)
+        ControlNetwork(0).Address = 1
         ControlNetwork(0).IP = "0.0.0.0"
         ControlNetwork(0).Password = 0
         ControlNetwork(0).ControllerType = CShort(3)
@@ -731,7 +731,7 @@ Public Module Main_bas
             DoAdvise = advBox.Response
         Else : advBox.Show(frmMain)          'dont cascade if main shows
             advBox.BringToFront()           'but insure adv is on top
-            DoAdvise = CShort(AdviseResponses.ResponseOK)
+            DoAdvise = AdviseResponses.ResponseOK
         End If
 
     End Function
@@ -745,7 +745,7 @@ Public Module Main_bas
         msg = msg & "Do you really want to " & SPrompt & "?"
 
         ' True only when the dialog answered ResponseYes.
-        IsSure = DoAdvise(CShort(AdviseLevels.AdviseWarningQuery), msg) = CShort(AdviseResponses.ResponseYes)
+        IsSure = DoAdvise(AdviseLevels.AdviseWarningQuery, msg) = AdviseResponses.ResponseYes
 
     End Function
     ''' <summary>
@@ -777,7 +777,7 @@ Public Module Main_bas
         ControlNetwork(Dst).Frame.Width = ControlNetwork(Src).Frame.Width
 
         'force reload of parameters and realign window info
-        ControlNetwork(Dst).PPVersion = CShort(0)
+        ControlNetwork(Dst).PPVersion = 0
 
         'to fix special stale window conditions
         CWindow(ControlNetwork(Dst).WIndex).Tag = Dst
@@ -791,12 +791,12 @@ Public Module Main_bas
         Dim w As Short
 
         If CWindow Is Nothing Then
-            ub = CShort(0)
+            ub = 0
         Else
             ub = CShort(CWindow.Length - 1)
         End If
 
-        w = CShort(-1)
+        w = -1
         For i = 0S To ub
             ' A window is free when its Tag is Nothing or -1. The function returns -1 when none is
             ' free.
@@ -816,7 +816,7 @@ Public Module Main_bas
         Dim PrePoint As Short       'pointer to prefix
         Dim TheString As String
 
-        PrePoint = CShort(0)
+        PrePoint = 0
         L = CShort(Len(FullPathSpec))
         For i = 1 To L
             TheString = Mid(FullPathSpec, i, 1)
@@ -903,18 +903,18 @@ Public Module Main_bas
 
             'going to online
             If Status > 2 And s < 4 Then
-                ControlNetwork(Unit).PPVersion = CShort(0)
+                ControlNetwork(Unit).PPVersion = 0
             End If
             Select Case Status
                 Case 0
-                    a = CShort(0)
+                    a = 0
                 Case 1
-                    If s < 2 Then a = CShort(1) ' only allow arm to go up if disabled or recently off-line
+                    If s < 2 Then a = 1 ' only allow arm to go up if disabled or recently off-line
                 Case 2
                     ' Online drops to 2 and Logging drops to 3. A 3 without logging falls to 2.
-                    If s = 4 Then a = CShort(2)
-                    If s = 5 Then a = CShort(3)
-                    If s = 3 And DataLogState = 0 Then a = CShort(2)
+                    If s = 4 Then a = 2
+                    If s = 5 Then a = 3
+                    If s = 3 And DataLogState = 0 Then a = 2
 
                 Case 3
                     If s = 0 Then a = 4S

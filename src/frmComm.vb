@@ -764,7 +764,7 @@ Public Class frmComm
                             Try
                                 ' A failed write is swallowed; tmrComm is still enabled below, so
                                 ' the transaction ends as a timeout.
-                                comMain.Write(tx, 0, CInt(TxMsgLen))
+                                comMain.Write(tx, 0, TxMsgLen)
                             Catch ex As Exception
                             End Try
                         End If

@@ -190,11 +190,10 @@ Public Class frmMain
         frmClock.MdiParent = Me
         frmClock.Show()
 
-        Dim tfrmComm As frmComm = frmComm
-        tfrmComm.Init(True)
-        tfrmComm.Hide()
+        frmComm.Init(True)
+        frmComm.Hide()
 
-        _frmComm = tfrmComm
+        _frmComm = frmComm
     End Sub
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -138,7 +138,6 @@ Public Class frmNetSummary
 
 
     Private Sub frmNetSummary_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        Dim Cancel As Boolean = e.Cancel
         Dim UnloadMode As CloseReason = e.CloseReason
 
         ' Only an MDI parent shutdown really closes the form. Any other close just hides it, so

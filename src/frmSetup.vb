@@ -61,7 +61,6 @@ Public Class frmSetup
 
     Public Sub cmdRestore_Click(sender As Object, e As System.EventArgs) Handles cmdRestore.Click
         Dim idx As Integer
-        Dim mct4, fdc4, p3 As Boolean
         Dim allP3 As Boolean = True
         Dim allFDCMCT4 As Boolean = False
         Dim allFDC4 As Boolean = False
@@ -117,40 +116,39 @@ Public Class frmSetup
         dirty = False
         If ControlNetwork IsNot Nothing Then
             For idx = 0 To ControlCount - 1
-                Dim trow = idx
                 ' Grid row index equals the ControlNetwork index. Edit and delete use
                 ' CurrentCell.RowIndex directly as the array index.
-                grdSummary(0, trow).Value = ControlNetwork(idx).Name
+                grdSummary(0, idx).Value = ControlNetwork(idx).Name
                 If Use_Ethernet Then
                     ' Shown as the IP, then " / ", then the address as an integer.
-                    grdSummary(1, trow).Value = ControlNetwork(idx).IP & " / " & CStr(CInt(ControlNetwork(idx).Address))
+                    grdSummary(1, idx).Value = ControlNetwork(idx).IP & " / " & CStr(ControlNetwork(idx).Address)
                 Else
-                    grdSummary(1, trow).Value = ControlNetwork(idx).Address
+                    grdSummary(1, idx).Value = ControlNetwork(idx).Address
                 End If
-                grdSummary(3, trow).Value = CommStatStr(ControlNetwork(idx).Status.CommStatus)
+                grdSummary(3, idx).Value = CommStatStr(ControlNetwork(idx).Status.CommStatus)
                 Select Case ControlNetwork(idx).ControllerType
                     Case ControllerTypeEnum.P_PLUS
-                        grdSummary(4, trow).Value = "P+"
-                        grdSummary(2, trow).Value = ControlNetwork(idx).Password
+                        grdSummary(4, idx).Value = "P+"
+                        grdSummary(2, idx).Value = ControlNetwork(idx).Password
                         allP3 = False
                     Case ControllerTypeEnum.P3
-                        grdSummary(4, trow).Value = "P3"
+                        grdSummary(4, idx).Value = "P3"
                         ' Only P+ units show a password. Other types get a single space.
-                        grdSummary(2, trow).Value = " "
+                        grdSummary(2, idx).Value = " "
                         ' allP3 stays True only when every listed controller is P3, and also when
                         ' the network is empty. In both cases the 57.6 K and 115.2 K rates stay
                         ' enabled.
                         allP3 = allP3 And True
                     Case ControllerTypeEnum.FDC_MCT4
-                        grdSummary(4, trow).Value = "MCT"
-                        grdSummary(2, trow).Value = " "
+                        grdSummary(4, idx).Value = "MCT"
+                        grdSummary(2, idx).Value = " "
                         allP3 = False
                         ' Any MCT unit whose status is above OFF limits the rate buttons to 9600
                         ' alone.
                         allFDCMCT4 = allFDCMCT4 Or (ControlNetwork(idx).Status.CommStatus > CommStatusEnum.OFF)
                     Case ControllerTypeEnum.FDC_FDC4
-                        grdSummary(4, trow).Value = "FDCx100" 'FDC4, FDC8, FDC16, FDC64, FDC100
-                        grdSummary(2, trow).Value = " "
+                        grdSummary(4, idx).Value = "FDCx100" 'FDC4, FDC8, FDC16, FDC64, FDC100
+                        grdSummary(2, idx).Value = " "
                         allP3 = False
                         ' Any FDCx100 unit whose status is above OFF disables 57.6 K and 115.2 K.
                         allFDC4 = allFDC4 Or (ControlNetwork(idx).Status.CommStatus > CommStatusEnum.OFF)
