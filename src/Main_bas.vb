@@ -372,8 +372,8 @@ Public Module Main_bas
 
         PPNPort = "com1"
         BaseTOInterval = MBRTU_BaseTOInterval
-        PPNBaud = 3          '19200 baud
-        PPNParity = 0       'none
+        PPNBaud = BaudEnum.B19200
+        PPNParity = PPNParityEnum.NONE
 
     End Sub
 
@@ -533,7 +533,7 @@ Public Module Main_bas
         ControlNetwork(0).Address = 1
         ControlNetwork(0).IP = "0.0.0.0"
         ControlNetwork(0).Password = 0
-        ControlNetwork(0).ControllerType = CShort(3)
+        ControlNetwork(0).ControllerType = ControllerTypeEnum.P3
         SaveNetwork()
     End Sub
     ''' <summary>
@@ -634,35 +634,35 @@ Public Module Main_bas
 
             Try
                 Select Case PPNBaud
-                    Case 0
+                    Case BaudEnum.B2400
                         CharTime = 4S
                         frmComm.comMain.BaudRate = 2400
-                    Case 1
+                    Case BaudEnum.B4800
                         CharTime = 2S
                         frmComm.comMain.BaudRate = 4800
-                    Case 2
+                    Case BaudEnum.B9600
                         CharTime = 1S
                         frmComm.comMain.BaudRate = 9600
-                    Case 3
+                    Case BaudEnum.B19200
                         CharTime = 1S
                         frmComm.comMain.BaudRate = 19200
-                    Case 4
+                    Case BaudEnum.B38400
                         CharTime = 1S
                         frmComm.comMain.BaudRate = 38400
-                    Case 5
+                    Case BaudEnum.B57600
                         CharTime = 1S
                         frmComm.comMain.BaudRate = 57600
-                    Case 6
+                    Case BaudEnum.B115200
                         CharTime = 1S
                         frmComm.comMain.BaudRate = 115200
 
                 End Select
                 Select Case PPNParity
-                    Case 0
+                    Case PPNParityEnum.NONE
                         frmComm.comMain.Parity = System.IO.Ports.Parity.None
-                    Case 1
+                    Case PPNParityEnum.ODD
                         frmComm.comMain.Parity = System.IO.Ports.Parity.Odd
-                    Case 2
+                    Case PPNParityEnum.EVEN
                         frmComm.comMain.Parity = System.IO.Ports.Parity.Even
 
                 End Select
@@ -684,7 +684,7 @@ Public Module Main_bas
             Catch ex As Exception
                 PortSetOK = False
                 If Not SilentMode Then
-                    DoAdvise(CShort(1), "Error setting COM Port!" & vbCrLf & "Communication Disabled" & vbCrLf & "Use Setup to select a valid port")
+                    DoAdvise(AdviseLevels.AdviseCritical, "Error setting COM Port!" & vbCrLf & "Communication Disabled" & vbCrLf & "Use Setup to select a valid port")
                 End If
             End Try
 

@@ -404,7 +404,7 @@ Public Class frmComm
                                             ' TT_GetUnits, so the conversion uses the unit read
                                             ' one cycle earlier. On the first pass it is whatever
                                             ' the control already held.
-                                            If ControlNetwork(PollControl).Status.ProcessUnit = 1 Then
+                                            If ControlNetwork(PollControl).Status.ProcessUnit = CtrlProcessUnit.DegC Then
                                                 ControlNetwork(PollControl).Data.ProcPV = degFtoC(MsgWordVal(RxMessage, 4))
                                             Else
                                                 ControlNetwork(PollControl).Data.ProcPV = MsgWordVal(RxMessage, 4)
@@ -439,9 +439,9 @@ Public Class frmComm
                                         Case TransactionTypes3.TT_GetUnits
                                             Select Case MsgWordVal(RxMessage, 4)
                                                 Case 1
-                                                    ControlNetwork(PollControl).Status.ProcessUnit = 1
+                                                    ControlNetwork(PollControl).Status.ProcessUnit = CtrlProcessUnit.DegC
                                                 Case 2
-                                                    ControlNetwork(PollControl).Status.ProcessUnit = 0
+                                                    ControlNetwork(PollControl).Status.ProcessUnit = CtrlProcessUnit.DegF
                                                 Case Else
                                                     ControlNetwork(PollControl).Status.ProcessUnit = -1
                                             End Select
@@ -490,9 +490,9 @@ Public Class frmComm
                                             ' other than 0, 1 or 2 leave ProcessUnit unchanged.
                                             Select Case MsgWordVal(RxMessage, offset + 142)
                                                 Case 0
-                                                    ControlNetwork(PollControl).Status.ProcessUnit = 1
+                                                    ControlNetwork(PollControl).Status.ProcessUnit = CtrlProcessUnit.DegC
                                                 Case 1
-                                                    ControlNetwork(PollControl).Status.ProcessUnit = 0
+                                                    ControlNetwork(PollControl).Status.ProcessUnit = CtrlProcessUnit.DegF
                                                 Case 2
                                                     ControlNetwork(PollControl).Status.ProcessUnit = -1
                                             End Select
@@ -525,9 +525,9 @@ Public Class frmComm
                                             ' in register 6.
                                             Select Case MsgWordVal(RxMessage, offset + 10)
                                                 Case 0
-                                                    ControlNetwork(PollControl).Status.ProcessUnit = 1
+                                                    ControlNetwork(PollControl).Status.ProcessUnit = CtrlProcessUnit.DegC
                                                 Case 1
-                                                    ControlNetwork(PollControl).Status.ProcessUnit = 0
+                                                    ControlNetwork(PollControl).Status.ProcessUnit = CtrlProcessUnit.DegF
                                                 Case 2
                                                     ControlNetwork(PollControl).Status.ProcessUnit = -1
                                             End Select
@@ -614,11 +614,11 @@ Public Class frmComm
                         UpdateCtrlCommStat(PollControl, 0, ControlNetwork(PollControl).Status.DatalogFlag)
                         Select Case LastException
                             Case 1, 2, 3
-                                Call DoAdvise(1, "Invalid data transfer with " & ControlName & vbCrLf & _
+                                Call DoAdvise(AdviseLevels.AdviseCritical, "Invalid data transfer with " & ControlName & vbCrLf & _
                                                  "Communication Disabled" & vbCrLf & _
                                                  "Check controller setup.", False)
                             Case 11
-                                Call DoAdvise(1, "Cannot find " & ControlName & vbCrLf & _
+                                Call DoAdvise(AdviseLevels.AdviseCritical, "Cannot find " & ControlName & vbCrLf & _
                                                  "Communication Disabled" & vbCrLf & _
                                                  "Check controller setup.", False)
                         End Select
@@ -632,13 +632,13 @@ Public Class frmComm
                         Select Case LastException
                             Case 11
                                 If Not Exception11NotifySet(PollControl) Then
-                                    Call DoAdvise(1, "Cannot find " & ControlName & vbCrLf & _
+                                    Call DoAdvise(AdviseLevels.AdviseCritical, "Cannot find " & ControlName & vbCrLf & _
                                                                       "Check controller setup.", False)
                                     Exception11NotifySet(PollControl) = True
                                 End If
                         End Select
                     Else
-                        Call DoAdvise(1, "MODBUS Comm Error from " & ControlName & vbCrLf & _
+                        Call DoAdvise(AdviseLevels.AdviseCritical, "MODBUS Comm Error from " & ControlName & vbCrLf & _
                                           ExceptionDescription, False)
                     End If
 
@@ -996,7 +996,7 @@ Public Class frmComm
                             ' bytes per register, which is TargetCount minus the five framing
                             ' bytes. Write functions echo the register address there instead, so
                             ' the count check is skipped for them.
-                            If MsgByteVal(Reply, 3) = TargetCount - 5 Or SentFunction = 6 Or SentFunction = 8 Or SentFunction = 16 Or SentFunction = 23 Then
+                            If MsgByteVal(Reply, 3) = TargetCount - 5 Or SentFunction = MBFunctionCodes.FC_WriteSingleRegister Or SentFunction = 8 Or SentFunction = MBFunctionCodes.FC_WriteMultipleRegisters Or SentFunction = MBFunctionCodes.FC_ReadWriteMultipleRegisters Then
                                 Dim CRC As Integer = GetCRC(Reply, ReplyLen - 2)
                                 ' The CRC travels low byte first, so the last byte is weighted by
                                 ' 256; trailing bytes 34h 12h give 1234h. A frame that fails this

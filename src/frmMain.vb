@@ -62,7 +62,7 @@ Public Class frmMain
         PPNPort = ""
         InitStrings()
         NSWinStatus = -1
-        BaseTOInterval = 50
+        BaseTOInterval = MBRTU_BaseTOInterval
 
         Dim parmresults As Boolean
         ' Saved settings are read before the network is loaded; defaults are used only when they
@@ -165,10 +165,10 @@ Public Class frmMain
         If parmresults = False Then
             ' Writes out the defaults so a settings file exists on the next start.
             WriteParms()
-            DoAdvise(1, "Setup File Not Found!", False)
+            DoAdvise(AdviseLevels.AdviseCritical, "Setup File Not Found!", False)
         End If
         If parmresults And ControlCount = 0 Then
-            DoAdvise(1, "Setup File May Not be Initialized!", False)
+            DoAdvise(AdviseLevels.AdviseCritical, "Setup File May Not be Initialized!", False)
         End If
         ' Main form takes 90% of the working area, e.g. 1920x1040 gives 1728x936.
         Me.Height = My.Computer.Screen.WorkingArea.Height * 0.9

@@ -50,8 +50,8 @@ Public Class frmSetUnit
         End If
 
         ' This only warns. Loading continues, so rows 0 to 31 are the expected range.
-        If GridRow > 31 Then
-            i = 1
+        If GridRow >= MAX_CONTROLLER_COUNT Then
+            i = AdviseLevels.AdviseCritical
             Cmd = "Too many controllers!"
             DoAdvise(i, Cmd)
         End If
@@ -73,7 +73,7 @@ Public Class frmSetUnit
             ' ControllerType codes 0, 3, 4 and 5 map to combo entries 0 to 3. Any other code fixes
             ' the address at 247 and locks the field.
             Select Case cntrltype
-                Case 0, 3, 4, 5
+                Case ControllerTypeEnum.P_PLUS, ControllerTypeEnum.P3, ControllerTypeEnum.FDC_MCT4, ControllerTypeEnum.FDC_FDC4
                     scrAddress.Enabled = True
                     scrAddress.Maximum = 247
 
@@ -110,13 +110,13 @@ Public Class frmSetUnit
 
             'Read Controller Type
             Select Case ControlNetwork(GridRow).ControllerType
-                Case 0
+                Case ControllerTypeEnum.P_PLUS
                     ComboCntrlerType.SelectedIndex = 0
-                Case 3
+                Case ControllerTypeEnum.P3
                     ComboCntrlerType.SelectedIndex = 1
-                Case 4
+                Case ControllerTypeEnum.FDC_MCT4
                     ComboCntrlerType.SelectedIndex = 2
-                Case 5
+                Case ControllerTypeEnum.FDC_FDC4
                     ComboCntrlerType.SelectedIndex = 3
                 Case Else
                     ComboCntrlerType.SelectedIndex = -1
@@ -366,13 +366,13 @@ Public Class frmSetUnit
                     'only do comparison if it was set once
                     UnitTypeIndex = -1
                     Select Case ControlNetwork(GridRow).ControllerType
-                        Case 0
+                        Case ControllerTypeEnum.P_PLUS
                             UnitTypeIndex = 0
-                        Case 3
+                        Case ControllerTypeEnum.P3
                             UnitTypeIndex = 1
-                        Case 4
+                        Case ControllerTypeEnum.FDC_MCT4
                             UnitTypeIndex = 2
-                        Case 5
+                        Case ControllerTypeEnum.FDC_FDC4
                             UnitTypeIndex = 3
 
                     End Select
@@ -387,13 +387,13 @@ Public Class frmSetUnit
                 ' Index -1 cannot reach here because ValidateSettings rejects it.
                 Select Case ComboCntrlerType.SelectedIndex
                     Case 0
-                        ControlNetwork(GridRow).ControllerType = 0
+                        ControlNetwork(GridRow).ControllerType = ControllerTypeEnum.P_PLUS
                     Case 1
-                        ControlNetwork(GridRow).ControllerType = 3
+                        ControlNetwork(GridRow).ControllerType = ControllerTypeEnum.P3
                     Case 2
-                        ControlNetwork(GridRow).ControllerType = 4
+                        ControlNetwork(GridRow).ControllerType = ControllerTypeEnum.FDC_MCT4
                     Case 3
-                        ControlNetwork(GridRow).ControllerType = 5
+                        ControlNetwork(GridRow).ControllerType = ControllerTypeEnum.FDC_FDC4
 
                 End Select
                 'Update the controller window
@@ -433,25 +433,25 @@ Public Class frmSetUnit
                 If Use_Ethernet = False Then
                     Dim controllerName As String = ""
                     Select Case ControlNetwork(GridRow).ControllerType
-                        Case 0, 5
+                        Case ControllerTypeEnum.P_PLUS, ControllerTypeEnum.FDC_FDC4
                             'Protocol Plus / FDC 100 Series
                             Select Case Main_bas.PPNBaud
-                                Case 5, 6
+                                Case BaudEnum.B57600, BaudEnum.B115200
                                     Select Case ControlNetwork(GridRow).ControllerType
-                                        Case 0
+                                        Case ControllerTypeEnum.P_PLUS
                                             controllerName = "Protocol Plus"
-                                        Case 5
+                                        Case ControllerTypeEnum.FDC_FDC4
                                             controllerName = "FDC 100 Series"
                                     End Select
-                                    i = 3
+                                    i = AdviseLevels.AdviseWarningMessage
                                     Cmd = "The " & controllerName & " control has a maximum baud rate of 38400." & Chr(13) & Chr(10) & "Check communication port settings." & Chr(13) & Chr(10) & "Hardware settings of other controller types will need to be changed to match."
                                     DoAdvise(i, Cmd)
                             End Select
 
-                        Case 4
+                        Case ControllerTypeEnum.FDC_MCT4
                             'FDC MCT4/B
-                            If Main_bas.PPNBaud <> 2 Then
-                                i = 3
+                            If Main_bas.PPNBaud <> BaudEnum.B9600 Then
+                                i = AdviseLevels.AdviseWarningMessage
                                 Cmd = "The FDC MCT4/B control requires a 9600 baud rate." & Chr(13) & Chr(10) & "Check communication port settings." & Chr(13) & Chr(10) & "Hardware settings of other controller types will need to be changed to match."
                                 DoAdvise(i, Cmd)
                             End If
@@ -529,17 +529,17 @@ Public Class frmSetUnit
             Dim s As String  ' Reused too
 
             If scrAddress.Value < scrAddress.Minimum Or scrAddress.Value > scrAddress.Maximum Then
-                i = 1
+                i = AdviseLevels.AdviseCritical
                 s = "Address is Out of Range"
                 DoAdvise(i, s)
                 ValidateSettings = False
             ElseIf (txtName.Text.Length = 0) Then
-                i = 1
+                i = AdviseLevels.AdviseCritical
                 s = "Cannot use a blank Name"
                 DoAdvise(i, s)
                 ValidateSettings = False
             ElseIf txtName.Text.Length > 22 Then
-                i = 1
+                i = AdviseLevels.AdviseCritical
                 s = "Name is too long"
                 DoAdvise(i, s)
                 ValidateSettings = False
@@ -549,7 +549,7 @@ Public Class frmSetUnit
                 For CCount As Integer = 0 To ControlCount - 1
                     If ControlNetwork(CCount).Name = txtName.Text Then
                         If frmSetup.Tag = "Insert" Or CCount <> GridRow Then
-                            i = 1
+                            i = AdviseLevels.AdviseCritical
                             s = "Cannot use a duplicate Name"
                             DoAdvise(i, s)
                             ValidateSettings = False
@@ -571,7 +571,7 @@ Public Class frmSetUnit
                             If (ControlNetwork(CCount).Status.CommStatus > 0 And chkEnableComm.CheckState = System.Windows.Forms.CheckState.Checked) Then
                                 If frmSetup.Tag = "Insert" Or CCount <> GridRow Then
 
-                                    i = 1
+                                    i = AdviseLevels.AdviseCritical
                                     s = "Cannot use a duplicate address"
                                     DoAdvise(i, s)
                                     ValidateSettings = False
@@ -595,7 +595,7 @@ Public Class frmSetUnit
                     If blnIsValidIPAddress = True Then
                         If blnIsValidIPAddress = True And (Not String.Equals(userEnteredIPAddress.ToString, Me.txtIP.Text) Or String.Equals(Me.txtIP.Text, "0.0.0.0")) Then
                             userEnteredIPAddress = Nothing
-                            i = 1
+                            i = AdviseLevels.AdviseCritical
                             s = "Invalid IP address"
                             DoAdvise(i, s)
                             ValidateSettings = False
@@ -604,7 +604,7 @@ Public Class frmSetUnit
                         End If
                     Else
                         'user input is wrong
-                        i = 1
+                        i = AdviseLevels.AdviseCritical
                         s = "Invalid IP address"
                         DoAdvise(i, s)
                         ValidateSettings = False

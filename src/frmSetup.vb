@@ -18,7 +18,7 @@ Public Class frmSetup
                 ' Insert is allowed on any filled row or on the first empty one, and only while
                 ' there are fewer than 32 units. For example, with 5 units, rows 1 to 6 allow
                 ' insert and row 7 does not.
-                cmdInsert.Enabled = (displayred <= (ControlCount + 1)) And (ControlCount < 32)
+                cmdInsert.Enabled = (displayred <= (ControlCount + 1)) And (ControlCount < MAX_CONTROLLER_COUNT)
                 cmdEdit.Enabled = displayred <= ControlCount
                 cmdDelete.Enabled = displayred <= ControlCount
             Else
@@ -77,7 +77,7 @@ Public Class frmSetup
         '---------------------------------------------------
         'Setting up summary table
         '---------------------------------------------------
-        grdSummary.RowCount = CInt(Coerce(If(ControlNetwork Is Nothing, 0, ControlNetwork.Length) + 1, 8, 32))
+        grdSummary.RowCount = CInt(Coerce(If(ControlNetwork Is Nothing, 0, ControlNetwork.Length) + 1, 8, MAX_CONTROLLER_COUNT))
         grdSummary.ReadOnly = True
         grdSummary.ColumnCount = 5
         grdSummary.Columns(0).Name = "Name"
@@ -204,20 +204,20 @@ Public Class frmSetup
 
         'Restore Parity
         Select Case PPNParity
-            Case 0
+            Case PPNParityEnum.NONE
                 optParity_0.Checked = True
-            Case 1
+            Case PPNParityEnum.ODD
                 optParity_1.Checked = True
-            Case 2
+            Case PPNParityEnum.EVEN
                 optParity_2.Checked = True
         End Select
 
         ' Only exactly 50 counts as the short timeout. Any other stored value is replaced with
         ' 1000 and shown as long, without enabling Accept.
-        If BaseTOInterval = 50 Then
+        If BaseTOInterval = MBRTU_BaseTOInterval Then
             chkExtTO.CheckState = CheckState.Unchecked
         Else
-            BaseTOInterval = (1000)
+            BaseTOInterval = MBTCP_BaseTOInterval
             chkExtTO.CheckState = CheckState.Checked
         End If
 
@@ -244,7 +244,7 @@ Public Class frmSetup
         If ControlNetwork Is Nothing Then ControlCount = 0
         displayred = grdSummary.CurrentCell.RowIndex + 1
 
-        If displayred > 0 And displayred <= (ControlCount + 1) And ControlCount < 32 Then
+        If displayred > 0 And displayred <= (ControlCount + 1) And ControlCount < MAX_CONTROLLER_COUNT Then
             Tag = "Insert"
             Dim SetUnit As New frmSetUnit
             SetUnit.CallerFormWidth = Screen.PrimaryScreen.Bounds.Width
@@ -350,9 +350,9 @@ Public Class frmSetup
             End If
 
             If chkExtTO.Checked Then
-                BaseTOInterval = (1000)
+                BaseTOInterval = MBTCP_BaseTOInterval
             Else
-                BaseTOInterval = (50)
+                BaseTOInterval = MBRTU_BaseTOInterval
             End If
 
             'Save all parameter data
@@ -392,10 +392,10 @@ Public Class frmSetup
                     End Select
                 Next
                 If mct4ProblemBaud Then
-                    DoAdvise(CType(3, AdviseLevels), "FDC MCT4/B controllers require a 9600 baud rate." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
+                    DoAdvise(AdviseLevels.AdviseWarningMessage, "FDC MCT4/B controllers require a 9600 baud rate." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
                 End If
                 If fdc4ppnx100ProblemBaud Then
-                    DoAdvise(CType(3, AdviseLevels), "Controllers exist with a maximum baud rate of 38400." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
+                    DoAdvise(AdviseLevels.AdviseWarningMessage, "Controllers exist with a maximum baud rate of 38400." & vbCrLf & "Check communication port settings." & vbCrLf & "Hardware settings of other controller types will need to be changed to match.", False)
                 End If
             End If
         End If

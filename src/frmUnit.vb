@@ -81,9 +81,9 @@ Public Class frmUnit
             Dim tempStr As String = ""
 
             Select Case ControlNetwork(IDX).Status.ProcessUnit
-                Case 0
+                Case CtrlProcessUnit.DegF
                     tempStr = Format(ControlNetwork(IDX).Data.ProcPV, "0.0") & "°F"
-                Case 1
+                Case CtrlProcessUnit.DegC
                     tempStr = Format(ControlNetwork(IDX).Data.ProcPV, "0.0") & "°C"
                 Case Else
                     tempStr = ControlNetwork(IDX).Data.ProcPV & "PU"
