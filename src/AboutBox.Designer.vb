@@ -32,7 +32,7 @@ Partial Class AboutBox
         Me.Label2 = New System.Windows.Forms.Label()
         Me.tmrSplash = New System.Windows.Forms.Timer(Me.components)
         Me.lblLicenseLvl = New System.Windows.Forms.Label()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.LicenseButton = New System.Windows.Forms.Button()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -131,13 +131,13 @@ Partial Class AboutBox
         Me.lblLicenseLvl.Text = "LICENSED TO: PREFERED CUSTOMER"
         Me.lblLicenseLvl.Visible = False
         '
-        'Button1
+        'LicenseButton
         '
-        Me.Button1.Location = New System.Drawing.Point(270, 314)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 27)
-        Me.Button1.TabIndex = 5
-        Me.Button1.Text = "License..."
+        Me.LicenseButton.Location = New System.Drawing.Point(270, 314)
+        Me.LicenseButton.Name = "LicenseButton"
+        Me.LicenseButton.Size = New System.Drawing.Size(75, 27)
+        Me.LicenseButton.TabIndex = 5
+        Me.LicenseButton.Text = "License..."
         '
         'AboutBox
         '
@@ -147,7 +147,7 @@ Partial Class AboutBox
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.CancelButton = Me.OKButton
         Me.ClientSize = New System.Drawing.Size(438, 353)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.LicenseButton)
         Me.Controls.Add(Me.lblLicenseLvl)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
@@ -178,5 +178,5 @@ Partial Class AboutBox
     Friend WithEvents Label2 As Label
     Friend WithEvents tmrSplash As Timer
     Friend WithEvents lblLicenseLvl As Label
-    Friend WithEvents Button1 As Button
+    Friend WithEvents LicenseButton As Button
 End Class

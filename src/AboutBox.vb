@@ -24,7 +24,7 @@ Public NotInheritable Class AboutBox
     ''' </summary>
     ''' <param name="sender">Object sender</param>
     ''' <param name="e">Event parameters</param>
-    Private Sub AboutBox1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub AboutBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Setup the form based on our needs
         Me.Text = "About"
         Me.LabelProductName.Text = SystemModel & " Software"
@@ -36,7 +36,7 @@ Public NotInheritable Class AboutBox
         ' must be set before the next line, which hides the License button while the timer runs.
         Me.tmrSplash.Enabled = Not UpAndRunning
         ' Only display EULA button if window has been closed
-        Me.Button1.Visible = IO.File.Exists(EULA) And Not tmrSplash.Enabled
+        Me.LicenseButton.Visible = IO.File.Exists(EULA) And Not tmrSplash.Enabled
     End Sub
 
     ''' <summary>
@@ -60,11 +60,11 @@ Public NotInheritable Class AboutBox
     End Sub
 
     ''' <summary>
-    ''' Handles the Click event of the Button1 control.
+    ''' Handles the Click event of the LicenseButton control.
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="EventArgs"/> instance containing the event data.</param>
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub LicenseButton_Click(sender As Object, e As EventArgs) Handles LicenseButton.Click
         ' Bring up a dialog with the user agreement
         Dim TD As TextDisplay
 

@@ -464,11 +464,11 @@ Public Class frmSetUnit
 
 
     Private Sub ComboCntrlerType_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboCntrlerType.SelectedIndexChanged
-        Dim test As Decimal
+        Dim PrevAddress As Decimal
 
         ' The address is held from before the range changes so it can be checked against the new
         ' limits.
-        test = scrAddress.Value
+        PrevAddress = scrAddress.Value
 
         txtIP.Visible = Use_Ethernet
         LblIPaddress.Visible = Use_Ethernet
@@ -495,7 +495,7 @@ Public Class frmSetUnit
         ' If the address range changes as a result of the different controller types
         ' check to see if the current address value is outside the min & max values
         ' then set it to the max.
-        If test < scrAddress.Minimum Or test > scrAddress.Maximum Then
+        If PrevAddress < scrAddress.Minimum Or PrevAddress > scrAddress.Maximum Then
             ' An address pushed out of range is set to the maximum, and communication is unchecked
             ' so a changed address is not used straight away.
             scrAddress.Value = scrAddress.Maximum

@@ -5,24 +5,24 @@ Public Class frmSetup
 
     Private Sub SetButtons()
         'Init buttons
-        Dim displayred As Integer = grdSummary.CurrentCell.RowIndex + 1
+        Dim displayRow As Integer = grdSummary.CurrentCell.RowIndex + 1
 
         ' This keeps the count at zero when there is no network array, so the checks below never
         ' index it.
         If ControlNetwork Is Nothing Then ControlCount = 0
 
-        ' displayred is the 1-based row number of the current cell.
-        If displayred > 0 And grdSummary.CurrentCell.Visible Then
+        ' displayRow is the 1-based row number of the current cell.
+        If displayRow > 0 And grdSummary.CurrentCell.Visible Then
             'Start with insert button
             If ControlCount > 0 Then
                 ' Insert is allowed on any filled row or on the first empty one, and only while
                 ' there are fewer than 32 units. For example, with 5 units, rows 1 to 6 allow
                 ' insert and row 7 does not.
-                cmdInsert.Enabled = (displayred <= (ControlCount + 1)) And (ControlCount < MAX_CONTROLLER_COUNT)
-                cmdEdit.Enabled = displayred <= ControlCount
-                cmdDelete.Enabled = displayred <= ControlCount
+                cmdInsert.Enabled = (displayRow <= (ControlCount + 1)) And (ControlCount < MAX_CONTROLLER_COUNT)
+                cmdEdit.Enabled = displayRow <= ControlCount
+                cmdDelete.Enabled = displayRow <= ControlCount
             Else
-                cmdInsert.Enabled = displayred = 1
+                cmdInsert.Enabled = displayRow = 1
                 cmdEdit.Enabled = False
                 cmdDelete.Enabled = False
             End If
@@ -239,12 +239,12 @@ Public Class frmSetup
     End Sub
 
     Private Sub cmdInsert_Click(sender As System.Object, e As System.EventArgs) Handles cmdInsert.Click
-        Dim displayred As Integer
+        Dim displayRow As Integer
 
         If ControlNetwork Is Nothing Then ControlCount = 0
-        displayred = grdSummary.CurrentCell.RowIndex + 1
+        displayRow = grdSummary.CurrentCell.RowIndex + 1
 
-        If displayred > 0 And displayred <= (ControlCount + 1) And ControlCount < MAX_CONTROLLER_COUNT Then
+        If displayRow > 0 And displayRow <= (ControlCount + 1) And ControlCount < MAX_CONTROLLER_COUNT Then
             Tag = "Insert"
             Dim SetUnit As New frmSetUnit
             SetUnit.CallerFormWidth = Screen.PrimaryScreen.Bounds.Width
@@ -287,7 +287,7 @@ Public Class frmSetup
         Dim ProblemNote As String = ""
         Dim ProblemQuestion As String = "save these settings"
         Dim LogoffCommChange As Boolean
-        Dim BaudChange As Boolean
+        Dim ParityChange As Boolean
         Dim mct4ProblemBaud As Boolean
         Dim fdc4ppnx100ProblemBaud As Boolean
 
@@ -310,17 +310,17 @@ Public Class frmSetup
                 LogoffCommChange = (PPNBaud <> BaudEnum.B115200)
             End If
             'Check for Parity byte incompatibilities with control
-            BaudChange = False
+            ParityChange = False
             If optParity_0.Checked Then
-                BaudChange = (PPNParity <> PPNParityEnum.NONE)
+                ParityChange = (PPNParity <> PPNParityEnum.NONE)
             ElseIf optParity_1.Checked Then
-                BaudChange = (PPNParity <> PPNParityEnum.ODD)
+                ParityChange = (PPNParity <> PPNParityEnum.ODD)
             ElseIf optParity_2.Checked Then
-                BaudChange = (PPNParity <> PPNParityEnum.EVEN)
+                ParityChange = (PPNParity <> PPNParityEnum.EVEN)
             End If
             ' Port names are compared ignoring case. A change to the port, baud or parity later
             ' reopens communication. A change to the timeout alone does not.
-            LogoffCommChange = (PPNPort.ToLower <> CBPorts.Text.ToLower) Or LogoffCommChange Or BaudChange
+            LogoffCommChange = (PPNPort.ToLower <> CBPorts.Text.ToLower) Or LogoffCommChange Or ParityChange
 
             PPNPort = CBPorts.Text
             If CBPorts.Text = "Ethernet" Then

@@ -22,7 +22,7 @@ Public Class StartupTests
         Ui.Run(Sub()
                    StartProgram()
                    Answer(Of AboutBox)(Sub(about)
-                                           license = about.Modal AndAlso about.Button1.Visible
+                                           license = about.Modal AndAlso about.LicenseButton.Visible
                                            about.OKButton.PerformClick()
                                        End Sub)
                    My.MyProject.Forms.frmMain.AboutToolStripMenuItem.PerformClick()
@@ -38,12 +38,12 @@ Public Class StartupTests
                    StartProgram()
                    Dim about As New AboutBox()
                    about.Show()
-                   Assert.True(about.Button1.Visible)
+                   Assert.True(about.LicenseButton.Visible)
                    Answer(Of TextDisplay)(Sub(license)
                                               shown = license.Text & ": " & license.RichTextBox1.Text
                                               license.Close()
                                           End Sub)
-                   about.Button1.PerformClick()
+                   about.LicenseButton.PerformClick()
                End Sub)
         Assert.StartsWith("End User License Agreement: End User License Agreement", shown)
         Assert.Contains("The license terms are not part of this source.", shown)

@@ -39,14 +39,14 @@ Public Class WindowTests
                    StartProgram()
                    Dim main As frmMain = My.MyProject.Forms.frmMain
                    Answer(Of frmAdvise)(Sub(query) query.cmdOK_2.PerformClick())
-                   main.ToolStripMenuItem1.PerformClick()
+                   main.ExitToolStripMenuItem.PerformClick()
                    Assert.True(main.Visible)
                    Assert.True(UpAndRunning)
 
                    CWindow(0).Left = 40
                    CWindow(0).Top = 30
                    Answer(Of frmAdvise)(Sub(query) query.cmdOK_1.PerformClick())
-                   main.ToolStripMenuItem1.PerformClick()
+                   main.ExitToolStripMenuItem.PerformClick()
                    Assert.False(main.Visible)
                End Sub)
         Dim saved() As String = File.ReadAllLines(network)
